@@ -1,0 +1,63 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Column3 As DataGridViewTextBoxColumn
+    Friend WithEvents Column4 As DataGridViewTextBoxColumn
+    Friend WithEvents ToolStripMenuItem7 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem8 As ToolStripMenuItem
+    Friend WithEvents StatusStrip1 As StatusStrip
+    Friend WithEvents MaxLabel As ToolStripStatusLabel
+    Friend WithEvents ToolStripSeparator10 As ToolStripSeparator
+    Friend WithEvents MinLabel As ToolStripStatusLabel
+    Friend WithEvents AvgLabel As ToolStripStatusLabel
+    Friend WithEvents ToolStripSeparator12 As ToolStripSeparator
+    Friend WithEvents SdLabel As ToolStripStatusLabel
+    Friend WithEvents ToolStripSeparator13 As ToolStripSeparator
+    Friend WithEvents CovLabel As ToolStripStatusLabel
+    Friend WithEvents ToolStripSeparator14 As ToolStripSeparator
+    Friend WithEvents ExportToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents ExportDataTableToExcellToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ExportDataLoggerToExcellToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents SavePictureToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents TextBox1 As TextBox
+    Friend WithEvents Chart1 As System.Windows.Forms.DataVisualization.Charting.Chart
+    Friend WithEvents ToolStripButton3 As ToolStripButton
+    Friend WithEvents ToolStripSeparator15 As ToolStripSeparator
+    Friend WithEvents AUTOSTOPb As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem9 As ToolStripMenuItem
+    Friend WithEvents ExportDataLoggerToTextFileToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents GraphToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem10 As ToolStripMenuItem
+    Friend WithEvents ExportDataLoggerToTextFileToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem11 As ToolStripMenuItem
+    Friend WithEvents ExportDataTableToTextFileToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripButton8 As ToolStripButton
+    Friend WithEvents LaToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents EnglishUnitedStatesToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ไทยToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents JapanToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator16 As ToolStripSeparator
+    Friend WithEvents ToolStripLabel1 As ToolStripLabel
+    Friend WithEvents ToolStripLabel5 As ToolStripLabel
+    Friend WithEvents ToolStripLabel6 As ToolStripLabel
+    Friend WithEvents ToolStripLabel7 As ToolStripLabel
+    Friend WithEvents ToolStripSeparator21 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator20 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator28 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator30 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator31 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator32 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator17 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator39 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator40 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator54 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator62 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator11 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator23 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator19 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator26 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator27 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator36 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator37 As ToolStripSeparator
+
+End Class
