@@ -13,11 +13,11 @@ Partial Public Class Form1
 
     Private _ReadGraphStatus As Integer
     Private _lastpoint As Integer
-    Private _tempData() As String 'เพิ่มเอง
+    Private _tempData(99999) As String 'เพิ่มเอง
     Private _tempcount As Double
 
 
-    Private _autostopG As Boolean
+    Private _autostopG As Boolean = True
     Private _Capacity As String
     Private _Unit, _UnitGraph As String
     Private _Maxforce As Double

@@ -6,6 +6,10 @@ Imports System.IO
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
+    Private _ConnectStatus As Integer
+    Private _Model, _SN, _Firmware As String
+    Private _Preload As Double
+
     ''''''''''''''''''''''''''''''''''''''''''''''''master connection function'''''''''''''''''''''''''''''''''''''''''''''
     Sub ConnectGauge()
 

@@ -192,8 +192,8 @@ Partial Public Class Form1
         ExportExcel()
     End Sub
     Private Sub AUTOSTOPb_Click(sender As Object, e As EventArgs) Handles AUTOSTOPb.Click
-        ' _autostopG starts False, so the first click turns auto stop on. The caption follows the
-        ' current language.
+        ' _autostopG starts True, as the caption shows, so the first click turns auto stop off.
+        ' The caption follows the current language.
         If _autostopG = True Then
             _autostopG = False
             Select Case My.Settings.SettingL

@@ -1,0 +1,15 @@
+Public Class MainWindowTests
+
+    <Fact>
+    Public Sub OpensInEnglishWithEmptyStatus()
+        Using form As Form1 = Gui.OpenForm()
+            Assert.Equal("Graph", form.TabControl1.TabPages(0).Text)
+            Assert.Equal("Data(0)", form.TabControl1.TabPages(1).Text)
+            Assert.Equal(">>Connect<<", form.ConnectToolStripMenuItem.Text)
+            Assert.Equal("Max : 0 N", form.MaxLabel.Text)
+            Assert.Equal("COV : 0 %", form.CovLabel.Text)
+            Assert.Equal("Connection : Not Connect", form.Chart1.Series(5).Name)
+            Assert.False(form.MenuStrip2.Enabled)
+        End Using
+    End Sub
+End Class
