@@ -4,8 +4,8 @@
 set -e
 cd "$(dirname "$0")"
 source stubs/setup.sh
-dotnet build src/ValsaRa.vbproj -nologo -v q
-dotnet build stubs/Gauge/Gauge.vbproj -nologo -v q
+dotnet build src/ValsaRa.vbproj -nologo -v q -clp:ErrorsOnly
+dotnet build stubs/Gauge/Gauge.vbproj -nologo -v q -clp:ErrorsOnly
 cd src/bin/Debug/net48
 # A number written to the print-key pipe presses the gauge's Print key with that reading.
 [ -p print-key ] || mkfifo print-key

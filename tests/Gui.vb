@@ -1,17 +1,69 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Opens Form1 as the program does, with the stored settings at their defaults.
+''' Opens Form1 as the program does, and answers its dialogs as a person does, by typing into them
+''' (xdotool) once they show.
 ''' </summary>
 Public Module Gui
 
-    Public Function OpenForm() As Form1
-        ValsaRa.My.MySettings.Default.SettingL = 0
+    Public Function OpenForm(Optional language As Integer = 0) As Form1
+        ValsaRa.My.MySettings.Default.SettingL = language
         ValsaRa.My.MySettings.Default.ScaleGraph = 0
         ValsaRa.My.MySettings.Default.DirectionGraphStatic = 0
         Dim form As New Form1
         form.Show()
         Application.DoEvents()
         Return form
+    End Function
+
+    ''' <summary>Once a window with this title shows, types the text into it and presses the key.</summary>
+    Public Function Answer(title As String, text As String, Optional key As String = "Return") As Task
+        Return Task.Run(
+            Sub()
+                Dim until As Date = Date.Now.AddSeconds(30)
+                Do Until Date.Now > until OrElse Xdotool("search", "--onlyvisible", "--name", "^" & title & "$") <> ""
+                    Threading.Thread.Sleep(200)
+                Loop
+                Threading.Thread.Sleep(500)
+                If text <> "" Then Xdotool("type", "--delay", "10", text)
+                Xdotool("key", key)
+            End Sub)
+    End Function
+
+    Public Function Xdotool(ParamArray args As String()) As String
+        Dim start As New ProcessStartInfo("xdotool", String.Join(" ", Array.ConvertAll(args, Function(a) """" & a & """"))) With {
+            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        Using p As Process = Process.Start(start)
+            Dim output As String = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return output.Trim()
+        End Using
+    End Function
+
+    ''' <summary>Lets the form run for a while, as the message loop does.</summary>
+    Public Sub Wait(milliseconds As Integer)
+        Dim until As Date = Date.Now.AddMilliseconds(milliseconds)
+        Do While Date.Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+    End Sub
+
+    ''' <summary>Does the action after the given time, from the form's message loop.</summary>
+    Public Sub After(milliseconds As Integer, action As Action)
+        Dim timer As New Timer With {.Interval = milliseconds}
+        AddHandler timer.Tick, Sub()
+                                   timer.Stop()
+                                   action()
+                               End Sub
+        timer.Start()
+    End Sub
+
+    Public Function TempFile(name As String) As String
+        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "valsara-tests")
+        IO.Directory.CreateDirectory(folder)
+        Dim path As String = IO.Path.Combine(folder, name)
+        IO.File.Delete(path)
+        Return path
     End Function
 End Module

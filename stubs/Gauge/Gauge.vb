@@ -62,6 +62,8 @@ Module Gauge
         cfmakeraw(termios)
         tcsetattr(slave, 0, termios)
 
+        Dim keys As New Thread(AddressOf PrintKey) With {.IsBackground = True}
+        keys.Start()
         ' The first answers must come as fast as a gauge's, so their code is made ready before the port opens.
         For Each request As Char In "!vpc"
             Reply(request)
@@ -76,8 +78,6 @@ Module Gauge
         symlink(slavePath, link)
         Console.WriteLine("gauge on " & link & " -> " & slavePath)
 
-        Dim keys As New Thread(AddressOf PrintKey) With {.IsBackground = True}
-        keys.Start()
         Try
             Dim buffer(255) As Byte
             Do

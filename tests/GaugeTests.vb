@@ -1,0 +1,146 @@
+''' <summary>
+''' The jobs that talk to the gauge, against its stand-in.
+''' </summary>
+Public Class GaugeTests
+
+    Private Shared Function Connected(gauge As GaugeStandIn) As Form1
+        Dim form As Form1 = Gui.OpenForm()
+        form.ConnectToolStripMenuItem.PerformClick()
+        Gui.Wait(300)
+        Return form
+    End Function
+
+    <Fact>
+    Public Sub ConnectFindsTheGaugeAndDisconnects()
+        Using gauge As New GaugeStandIn("--id", """DFS-200 200N 87654321 2.10"""), form As Form1 = Connected(gauge)
+            Assert.Equal("DFS-200200", form.Label4.Text)
+            Assert.Equal("SN87654321", form.Label5.Text)
+            Assert.Equal("Connection : DFS-200200", form.Chart1.Series(5).Name)
+            Assert.Equal("Capacity : 200 N", form.Chart1.Series(6).Name)
+            Assert.Equal("S/N : 87654321", form.Chart1.Series(7).Name)
+            Assert.True(form.MenuStrip2.Enabled And form.ToolStripButton6.Enabled And form.ToolStripButton7.Enabled)
+            Assert.Equal("Disconnect", form.ConnectToolStripMenuItem.Text)
+
+            form.ConnectToolStripMenuItem.PerformClick()
+            Assert.Equal("Disconnect", form.Label4.Text)
+            Assert.Equal(">>Connect<<", form.ConnectToolStripMenuItem.Text)
+            Assert.False(form.MenuStrip2.Enabled)
+            Assert.False(form.SerialPort1.IsOpen)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ConnectWithoutGaugeEndsInNotFound()
+        Using form As Form1 = Gui.OpenForm()
+            form.ConnectToolStripMenuItem.PerformClick()
+            Assert.Equal("Not Found", form.Label4.Text)
+            Assert.Equal("Connection : Not Found", form.Chart1.Series(5).Name)
+            Assert.False(form.MenuStrip2.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TensionRunStopsByItselfWithTheGaugesPeak()
+        Using gauge As New GaugeStandIn("--tests", "150"), form As Form1 = Connected(gauge)
+            Dim started As Date = Date.Now
+            Gui.After(10000, Sub() form.NewToolStripMenuItem1.PerformClick())
+            form.NewToolStripMenuItem1.PerformClick()
+            Assert.InRange((Date.Now - started).TotalSeconds, 2, 8)
+            Assert.Equal("Peak Tension : 150 N   ", form.Chart1.Series(1).Name)
+            Assert.StartsWith("All Time : ", form.Chart1.Series(2).Name)
+            Dim logged As Integer = CInt(form.Chart1.Series(4).Name.Split(" "c)(3))
+            Assert.InRange(logged, 20, 100)
+            Assert.Equal(logged, form.Chart1.Series(0).Points.Count)
+            Assert.Equal(150.0, form.Chart1.Series(0).Points.Max(Function(p) p.YValues(0)))
+            Assert.Equal("START Plot Graph", form.NewToolStripMenuItem1.Text)
+            Assert.True(form.ToolStripMenuItem2.Enabled And form.ClearGraphToolStripMenuItem.Enabled)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Auto stop waits until the peak passes 1 % of the capacity in the gauge's unit: 3 lbf is over
+    ''' 1 % of 500 N (1.12 lbf), while 3 N is under it (5 N), so that run goes on until STOP.
+    ''' </summary>
+    <Theory>
+    <InlineData("lbf", True)>
+    <InlineData("N", False)>
+    Public Sub AutoStopThresholdFollowsTheUnit(unit As String, stopsByItself As Boolean)
+        Using gauge As New GaugeStandIn("--tests", "3", "--unit", unit), form As Form1 = Connected(gauge)
+            Dim started As Date = Date.Now
+            Gui.After(7000, Sub() form.NewToolStripMenuItem1.PerformClick())
+            form.NewToolStripMenuItem1.PerformClick()
+            Assert.Equal(stopsByItself, (Date.Now - started).TotalSeconds < 6)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CompressionRunStoppedByHandReportsTheCompressionPeak()
+        Using gauge As New GaugeStandIn("--tests", "-80"), form As Form1 = Connected(gauge)
+            form.TensionToolStripMenuItem.PerformClick()
+            form.AUTOSTOPb.PerformClick()
+            Assert.Equal("AUTO STOP : OFF", form.AUTOSTOPb.Text)
+            Gui.After(4000, Sub() form.NewToolStripMenuItem1.PerformClick())
+            form.NewToolStripMenuItem1.PerformClick()
+            Assert.Equal("Peak Compression : -80 N   ", form.Chart1.Series(1).Name)
+            Assert.Equal(-80.0, form.Chart1.Series(0).Points.Min(Function(p) p.YValues(0)))
+            Assert.Equal(0.0, form.Chart1.Series(0).Points.Max(Function(p) p.YValues(0)))
+
+            form.ToolStripMenuItem2.PerformClick()
+            Dim row As DataGridViewRow = form.DataGridView1.Rows(0)
+            Assert.Equal({"1", "Compression", "80", "N   "}, Array.ConvertAll(row.Cells.Cast(Of DataGridViewCell).ToArray(), Function(c) CStr(c.Value)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AddToTableAddsThePeakAndUpdatesTheStatistics()
+        Using gauge As New GaugeStandIn("--tests", "120"), form As Form1 = Connected(gauge)
+            form.NewToolStripMenuItem1.PerformClick()
+            form.ToolStripMenuItem2.PerformClick()
+            Assert.False(form.ToolStripMenuItem2.Enabled)
+            Dim row As DataGridViewRow = form.DataGridView1.Rows(0)
+            Assert.Equal({"1", "Tension", "120", "N   "}, Array.ConvertAll(row.Cells.Cast(Of DataGridViewCell).ToArray(), Function(c) CStr(c.Value)))
+            Assert.Equal("Max : 120.0000N   ", form.MaxLabel.Text)
+            Assert.Equal("Data(1)", form.TabControl1.TabPages(1).Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DownloadFromMemoryAppendsTheStoredReadings()
+        Using gauge As New GaugeStandIn("--memory", """T 12.5,C 8.25"""), form As Form1 = Connected(gauge)
+            form.DataGridView1.Rows.Add(1, "Tension", 10, "N")
+            Dim message As Task = Gui.Answer(" ", "")
+            form.ToolStripButton6.PerformClick()
+            message.Wait()
+            Assert.Equal(3, form.DataGridView1.RowCount)
+            Dim row As DataGridViewRow = form.DataGridView1.Rows(2)
+            Assert.Equal({"3", "Compression", "8.25", "N"}, Array.ConvertAll(row.Cells.Cast(Of DataGridViewCell).ToArray(), Function(c) CStr(c.Value)))
+            Assert.Equal("Data(3)", form.TabControl1.TabPages(1).Text)
+            Assert.Equal("Max : 12.5000N", form.MaxLabel.Text)
+            Assert.Equal("Download from memory", form.ToolStripButton6.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReceiveFromPrintButtonAddsTheReading()
+        Using gauge As New GaugeStandIn(), form As Form1 = Connected(gauge)
+            Gui.After(1000, Sub()
+                                Assert.Equal("Stop Waiting", form.ToolStripButton7.Text)
+                                gauge.PressPrint("-4.75")
+                            End Sub)
+            form.ToolStripButton7.PerformClick()
+            Dim row As DataGridViewRow = form.DataGridView1.Rows(0)
+            Assert.Equal({"1", "Compression", "4.75", "N"}, Array.ConvertAll(row.Cells.Cast(Of DataGridViewCell).ToArray(), Function(c) CStr(c.Value)))
+            Assert.Equal("Max : 4.7500N", form.MaxLabel.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SecondClickCancelsTheWaitForPrint()
+        Using gauge As New GaugeStandIn(), form As Form1 = Connected(gauge)
+            Gui.After(1000, Sub() form.ToolStripButton7.PerformClick())
+            form.ToolStripButton7.PerformClick()
+            Assert.Equal(0, form.DataGridView1.RowCount)
+            Assert.Equal("Receive from device", form.ToolStripButton7.Text)
+        End Using
+    End Sub
+End Class
