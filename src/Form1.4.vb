@@ -59,7 +59,9 @@ Partial Public Class Form1
             Next
             SaveFileDialog.FileName = "DATA.D"
             SaveFileDialog.Title = "Save"
-            SaveFileDialog.ShowDialog()
+            If SaveFileDialog.ShowDialog() <> DialogResult.OK Then
+                Exit Sub
+            End If
 
             Try
                 ' Write all textvalues to a text file

@@ -107,12 +107,23 @@ Partial Public Class Form1
             End Select
         Catch ex As Exception
             ' Any exception lands here, including an empty grid or a cell value that cannot
-            ' convert to Double. These fallback texts are Japanese whatever the language setting.
-            Me.MaxLabel.Text = "最大値 : " & "0" & " " & Me.Label3.Text
-            Me.MinLabel.Text = "最小値 : " & "0" & " " & Me.Label3.Text
-            Me.AvgLabel.Text = "平均値 : " & "0" & " " & Me.Label3.Text
-            Me.SdLabel.Text = "標準偏差 : " & "0" & " " & Me.Label3.Text
-            Me.CovLabel.Text = "変動係数 : " & "0" & " %"
+            ' convert to Double, and zeros are shown in the current language.
+            Select Case My.Settings.SettingL
+                Case 0
+                    Me.MaxLabel.Text = "Max : " & "0" & " " & Me.Label3.Text
+                    Me.MinLabel.Text = "Min : " & "0" & " " & Me.Label3.Text
+                    Me.AvgLabel.Text = "Avg : " & "0" & " " & Me.Label3.Text
+                    Me.SdLabel.Text = "SD : " & "0" & " " & Me.Label3.Text
+                    Me.CovLabel.Text = "COV : " & "0" & " %"
+                Case 1
+
+                Case 2
+                    Me.MaxLabel.Text = "最大値 : " & "0" & " " & Me.Label3.Text
+                    Me.MinLabel.Text = "最小値 : " & "0" & " " & Me.Label3.Text
+                    Me.AvgLabel.Text = "平均値 : " & "0" & " " & Me.Label3.Text
+                    Me.SdLabel.Text = "標準偏差 : " & "0" & " " & Me.Label3.Text
+                    Me.CovLabel.Text = "変動係数 : " & "0" & " %"
+            End Select
         End Try
 
     End Sub

@@ -7,6 +7,7 @@ Public Class Printer
     Public Sub prt(ByVal text As String)
         _text = text
         Dim document As New System.Drawing.Printing.PrintDocument
+        document.DefaultPageSettings.Margins = New System.Drawing.Printing.Margins(50, 50, 50, 50)
         AddHandler document.PrintPage, AddressOf PrintPage
         document.Print()
     End Sub
@@ -14,7 +15,7 @@ Public Class Printer
     Private Sub PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
         Dim format As New StringFormat
         format.SetTabStops(0, {40})
-        e.Graphics.DrawString(_text, New Font("Tahoma", 8), Brushes.Black, e.MarginBounds, format)
+        e.Graphics.DrawString(_text, New Font("Tahoma", 7), Brushes.Black, e.MarginBounds, format)
         e.HasMorePages = False
     End Sub
 End Class

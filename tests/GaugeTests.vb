@@ -3,7 +3,7 @@
 ''' </summary>
 Public Class GaugeTests
 
-    Private Shared Function Connected(gauge As GaugeStandIn) As Form1
+    Friend Shared Function Connected(gauge As GaugeStandIn) As Form1
         Dim form As Form1 = Gui.OpenForm()
         form.ConnectToolStripMenuItem.PerformClick()
         Gui.Wait(300)
