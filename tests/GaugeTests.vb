@@ -110,7 +110,7 @@ Public Class GaugeTests
             form.DataGridView1.Rows.Add(1, "Tension", 10, "N")
             Dim message As Task = Gui.Answer(" ", "")
             form.ToolStripButton6.PerformClick()
-            message.Wait()
+            Gui.Finish(message)
             Assert.Equal(3, form.DataGridView1.RowCount)
             Dim row As DataGridViewRow = form.DataGridView1.Rows(2)
             Assert.Equal({"3", "Compression", "8.25", "N"}, Array.ConvertAll(row.Cells.Cast(Of DataGridViewCell).ToArray(), Function(c) CStr(c.Value)))

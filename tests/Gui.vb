@@ -16,19 +16,39 @@ Public Module Gui
         Return form
     End Function
 
-    ''' <summary>Once a window with this title shows, types the text into it and presses the key.</summary>
+    ''' <summary>
+    ''' Once a window with this title shows, types the text into it and presses the key, and again
+    ''' while it stays open.
+    ''' </summary>
     Public Function Answer(title As String, text As String, Optional key As String = "Return") As Task
         Return Task.Run(
             Sub()
                 Dim until As Date = Date.Now.AddSeconds(30)
-                Do Until Date.Now > until OrElse Xdotool("search", "--onlyvisible", "--name", "^" & title & "$") <> ""
-                    Threading.Thread.Sleep(200)
+                Dim tries As Integer
+                Do Until Date.Now > until
+                    If Xdotool("search", "--onlyvisible", "--name", "^" & title & "$") = "" Then
+                        If tries > 0 Then Return
+                    Else
+                        Threading.Thread.Sleep(800)
+                        If text <> "" Then
+                            Xdotool("key", "ctrl+a")
+                            Xdotool("type", "--delay", "10", text)
+                        End If
+                        Xdotool("key", key)
+                        tries += 1
+                    End If
+                    Threading.Thread.Sleep(300)
                 Loop
-                Threading.Thread.Sleep(500)
-                If text <> "" Then Xdotool("type", "--delay", "10", text)
-                Xdotool("key", key)
             End Sub)
     End Function
+
+    ''' <summary>Lets the form run until the dialog's answer is done.</summary>
+    Public Sub Finish(answer As Task)
+        Do Until answer.IsCompleted
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+    End Sub
 
     Public Function Xdotool(ParamArray args As String()) As String
         Dim start As New ProcessStartInfo("xdotool", String.Join(" ", Array.ConvertAll(args, Function(a) """" & a & """"))) With {

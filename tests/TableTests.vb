@@ -14,7 +14,7 @@ Public Class TableTests
         Dim form As Form1 = Gui.OpenForm()
         Dim dialog As Task = Gui.Answer("Open", path)
         form.OpenToolStripMenuItem.PerformClick()
-        dialog.Wait()
+        Gui.Finish(dialog)
         Return form
     End Function
 
@@ -75,7 +75,7 @@ Public Class TableTests
             form.DataGridView1.Rows.Add(2, "Compression", 3.1, "N")
             Dim dialog As Task = Gui.Answer("Save", path)
             form.SaveToolStripMenuItem.PerformClick()
-            dialog.Wait()
+            Gui.Finish(dialog)
             Assert.Equal("DATA;2;1:Tension:5.2:N/2:Compression:3.1:N/", IO.File.ReadAllText(path))
 
             form.NewToolStripMenuItem.PerformClick()
@@ -92,11 +92,10 @@ Public Class TableTests
     Public Sub CancelledSaveWritesNothing()
         Using form As Form1 = Gui.OpenForm()
             form.DataGridView1.Rows.Add(1, "Tension", 5.2, "N")
-            Dim files As Integer = IO.Directory.GetFiles(Environment.CurrentDirectory).Length
             IO.File.Delete("DATA.D")
             Dim dialog As Task = Gui.Answer("Save", "", "Escape")
             form.SaveToolStripMenuItem.PerformClick()
-            dialog.Wait()
+            Gui.Finish(dialog)
             Assert.False(IO.File.Exists("DATA.D"))
         End Using
     End Sub
@@ -110,7 +109,7 @@ Public Class TableTests
             Gui.Wait(700)
             Dim dialog As Task = Gui.Answer("Save", path)
             form.ToolStripButton8.PerformClick()
-            dialog.Wait()
+            Gui.Finish(dialog)
             Assert.Equal({"Max : 12.0000N,Min : 5.0000N,Avg : 8.5000N,SD : 3.5000N,COV : 41.1765%", "",
                           "No" & vbTab & "Direction" & vbTab & "Force" & vbTab & "Unit" & vbTab & "P/F",
                           "1" & vbTab & "Tension" & vbTab & "5" & vbTab & "N" & vbTab & "Pass",
@@ -136,7 +135,7 @@ Public Class TableTests
             form.NewToolStripMenuItem1.PerformClick()
             Dim dialog As Task = Gui.Answer("Save", path)
             form.ExportDataLoggerToTextFileToolStripMenuItem.PerformClick()
-            dialog.Wait()
+            Gui.Finish(dialog)
             Dim lines As String() = IO.File.ReadAllLines(path)
             Assert.Equal("No" & vbTab & "Time(sec)" & vbTab & "Force(N   )", lines(0))
             Assert.Equal(form.Chart1.Series(0).Points.Count + 1, lines.Length)
@@ -177,7 +176,7 @@ Public Class TableTests
         Using form As Form1 = Gui.OpenForm()
             Dim dialog As Task = Gui.Answer("Save Picture", path)
             form.SavePictureToolStripMenuItem.PerformClick()
-            dialog.Wait()
+            Gui.Finish(dialog)
             Using image As Image = Image.FromFile(path)
                 Assert.Equal(form.Chart1.Size, image.Size)
                 Assert.Equal(Imaging.ImageFormat.Png, image.RawFormat)
