@@ -181,7 +181,11 @@ Partial Public Class Form1
 
 
         NewToolStripMenuItem1.Text = "グラフ開始"
-        AUTOSTOPb.Text = "自動停止：オン"
+        If _autostopG Then
+            AUTOSTOPb.Text = "自動停止：オン"
+        Else
+            AUTOSTOPb.Text = "自動停止：オフ"
+        End If
         If _direction = 0 Then
             TensionToolStripMenuItem.Text = "引張（プル）"
         Else
@@ -283,7 +287,11 @@ Partial Public Class Form1
         TabControl1.TabPages(1).Text = "ตาราง ข้อมูล(0)"
 
         NewToolStripMenuItem1.Text = "เริ่มทดสอบ"
-        AUTOSTOPb.Text = "หยุดอัตโนมัติ : เปิด"
+        If _autostopG Then
+            AUTOSTOPb.Text = "หยุดอัตโนมัติ : เปิด"
+        Else
+            AUTOSTOPb.Text = "หยุดอัตโนมัติ : ปิด"
+        End If
         If _direction = 0 Then
             TensionToolStripMenuItem.Text = "ทิศทาง : วัดแรงดึง"
         Else
@@ -375,7 +383,11 @@ Partial Public Class Form1
         TabControl1.TabPages(1).Text = "Data(0)"
 
         NewToolStripMenuItem1.Text = "START Plot Graph"
-        AUTOSTOPb.Text = "AUTO STOP : ON"
+        If _autostopG Then
+            AUTOSTOPb.Text = "AUTO STOP : ON"
+        Else
+            AUTOSTOPb.Text = "AUTO STOP : OFF"
+        End If
         If _direction = 0 Then
             TensionToolStripMenuItem.Text = "Direction : Tension"
         Else

@@ -268,8 +268,12 @@ Partial Class Form1
         Me.ToolStripLabel3.Enabled = False
         Me.ToolStripTextBox5.Enabled = False
         Me.ToolStripTextBox5.Text = "0"
+        Me.ToolStripTextBox5.BackColor = Color.White
+        Me.ToolStripTextBox5.Size = New Size(50, 25)
         Me.ToolStripTextBox7.Enabled = False
         Me.ToolStripTextBox7.Text = "0"
+        Me.ToolStripTextBox7.BackColor = Color.White
+        Me.ToolStripTextBox7.Size = New Size(50, 25)
         Me.ToolStripLabel5.Visible = False
         Me.ToolStripLabel6.Visible = False
         Me.ToolStripLabel7.Visible = False

@@ -10,6 +10,8 @@ Public Class MainWindowTests
             Assert.Equal("COV : 0 %", form.CovLabel.Text)
             Assert.Equal("Connection : Not Connect", form.Chart1.Series(5).Name)
             Assert.False(form.MenuStrip2.Enabled)
+            Assert.Equal({"0", "0"}, {form.ToolStripTextBox5.Text, form.ToolStripTextBox7.Text})
+            Assert.Equal(Color.White, form.ToolStripTextBox5.BackColor)
         End Using
     End Sub
 End Class
