@@ -103,6 +103,14 @@ Partial Class Form1
         Me.components = New System.ComponentModel.Container()
         Dim ChartArea1 As New System.Windows.Forms.DataVisualization.Charting.ChartArea()
         Dim Legend1 As New System.Windows.Forms.DataVisualization.Charting.Legend()
+        Dim Series1 As New System.Windows.Forms.DataVisualization.Charting.Series()
+        Dim Series2 As New System.Windows.Forms.DataVisualization.Charting.Series()
+        Dim Series3 As New System.Windows.Forms.DataVisualization.Charting.Series()
+        Dim Series4 As New System.Windows.Forms.DataVisualization.Charting.Series()
+        Dim Series5 As New System.Windows.Forms.DataVisualization.Charting.Series()
+        Dim Series6 As New System.Windows.Forms.DataVisualization.Charting.Series()
+        Dim Series7 As New System.Windows.Forms.DataVisualization.Charting.Series()
+        Dim Series8 As New System.Windows.Forms.DataVisualization.Charting.Series()
         Me.Timer1 = New Timer(Me.components)
         Me.SerialPort1 = New System.IO.Ports.SerialPort(Me.components)
         Me.MenuStrip1 = New MenuStrip()
@@ -225,14 +233,46 @@ Partial Class Form1
         Me.Chart1.ChartAreas.Add(ChartArea1)
         Legend1.Name = "Legend1"
         Me.Chart1.Legends.Add(Legend1)
-        For i As Integer = 0 To 7
-            Dim Series As New System.Windows.Forms.DataVisualization.Charting.Series()
-            Series.ChartArea = "ChartArea1"
-            Series.Legend = "Legend1"
-            Series.ChartType = System.Windows.Forms.DataVisualization.Charting.SeriesChartType.Line
-            Series.Name = "Series" & (i + 1)
-            Me.Chart1.Series.Add(Series)
-        Next
+        Series1.ChartArea = "ChartArea1"
+        Series1.ChartType = System.Windows.Forms.DataVisualization.Charting.SeriesChartType.Line
+        Series1.Legend = "Legend1"
+        Series1.Name = "Series1"
+        Me.Chart1.Series.Add(Series1)
+        Series2.ChartArea = "ChartArea1"
+        Series2.ChartType = System.Windows.Forms.DataVisualization.Charting.SeriesChartType.Line
+        Series2.Legend = "Legend1"
+        Series2.Name = "Series2"
+        Me.Chart1.Series.Add(Series2)
+        Series3.ChartArea = "ChartArea1"
+        Series3.ChartType = System.Windows.Forms.DataVisualization.Charting.SeriesChartType.Line
+        Series3.Legend = "Legend1"
+        Series3.Name = "Series3"
+        Me.Chart1.Series.Add(Series3)
+        Series4.ChartArea = "ChartArea1"
+        Series4.ChartType = System.Windows.Forms.DataVisualization.Charting.SeriesChartType.Line
+        Series4.Legend = "Legend1"
+        Series4.Name = "Series4"
+        Me.Chart1.Series.Add(Series4)
+        Series5.ChartArea = "ChartArea1"
+        Series5.ChartType = System.Windows.Forms.DataVisualization.Charting.SeriesChartType.Line
+        Series5.Legend = "Legend1"
+        Series5.Name = "Series5"
+        Me.Chart1.Series.Add(Series5)
+        Series6.ChartArea = "ChartArea1"
+        Series6.ChartType = System.Windows.Forms.DataVisualization.Charting.SeriesChartType.Line
+        Series6.Legend = "Legend1"
+        Series6.Name = "Series6"
+        Me.Chart1.Series.Add(Series6)
+        Series7.ChartArea = "ChartArea1"
+        Series7.ChartType = System.Windows.Forms.DataVisualization.Charting.SeriesChartType.Line
+        Series7.Legend = "Legend1"
+        Series7.Name = "Series7"
+        Me.Chart1.Series.Add(Series7)
+        Series8.ChartArea = "ChartArea1"
+        Series8.ChartType = System.Windows.Forms.DataVisualization.Charting.SeriesChartType.Line
+        Series8.Legend = "Legend1"
+        Series8.Name = "Series8"
+        Me.Chart1.Series.Add(Series8)
         Me.Chart1.Dock = DockStyle.Fill
         '
         'TabControl1

@@ -26,10 +26,12 @@ Public Module Gui
                 Dim until As Date = Date.Now.AddSeconds(30)
                 Dim tries As Integer
                 Do Until Date.Now > until
-                    If Xdotool("search", "--onlyvisible", "--name", "^" & title & "$") = "" Then
+                    Dim window As String = Xdotool("search", "--onlyvisible", "--name", "^" & title & "$")
+                    If window = "" Then
                         If tries > 0 Then Return
                     Else
                         Threading.Thread.Sleep(800)
+                        Xdotool("windowfocus", window.Split(CChar(vbLf))(0))
                         If text <> "" Then
                             Xdotool("key", "ctrl+a")
                             Xdotool("type", "--delay", "10", text)
