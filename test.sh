@@ -9,4 +9,4 @@ if [ -z "$DISPLAY" ]; then
   export DISPLAY=:97
   sleep 1
 fi
-dotnet test tests/ValsaRa.Tests.vbproj "$@"
+timeout 1500 dotnet test tests/ValsaRa.Tests.vbproj "$@"
