@@ -86,8 +86,7 @@ Public Class GaugeTests
             Assert.Equal(0.0, form.Chart1.Series(0).Points.Max(Function(p) p.YValues(0)))
 
             form.ToolStripMenuItem2.PerformClick()
-            Dim row As DataGridViewRow = form.DataGridView1.Rows(0)
-            Assert.Equal({"1", "Compression", "80", "N   "}, Array.ConvertAll(row.Cells.Cast(Of DataGridViewCell).ToArray(), Function(c) CStr(c.Value)))
+            Assert.Equal({"1", "Compression", "80", "N   "}, Gui.Cells(form, 0))
         End Using
     End Sub
 
@@ -97,8 +96,7 @@ Public Class GaugeTests
             form.NewToolStripMenuItem1.PerformClick()
             form.ToolStripMenuItem2.PerformClick()
             Assert.False(form.ToolStripMenuItem2.Enabled)
-            Dim row As DataGridViewRow = form.DataGridView1.Rows(0)
-            Assert.Equal({"1", "Tension", "120", "N   "}, Array.ConvertAll(row.Cells.Cast(Of DataGridViewCell).ToArray(), Function(c) CStr(c.Value)))
+            Assert.Equal({"1", "Tension", "120", "N   "}, Gui.Cells(form, 0))
             Assert.Equal("Max : 120.0000N   ", form.MaxLabel.Text)
             Assert.Equal("Data(1)", form.TabControl1.TabPages(1).Text)
         End Using
@@ -112,8 +110,7 @@ Public Class GaugeTests
             form.ToolStripButton6.PerformClick()
             Gui.Finish(message)
             Assert.Equal(3, form.DataGridView1.RowCount)
-            Dim row As DataGridViewRow = form.DataGridView1.Rows(2)
-            Assert.Equal({"3", "Compression", "8.25", "N"}, Array.ConvertAll(row.Cells.Cast(Of DataGridViewCell).ToArray(), Function(c) CStr(c.Value)))
+            Assert.Equal({"3", "Compression", "8.25", "N"}, Gui.Cells(form, 2))
             Assert.Equal("Data(3)", form.TabControl1.TabPages(1).Text)
             Assert.Equal("Max : 12.5000N", form.MaxLabel.Text)
             Assert.Equal("Download from memory", form.ToolStripButton6.Text)
@@ -128,8 +125,7 @@ Public Class GaugeTests
                                 gauge.PressPrint("-4.75")
                             End Sub)
             form.ToolStripButton7.PerformClick()
-            Dim row As DataGridViewRow = form.DataGridView1.Rows(0)
-            Assert.Equal({"1", "Compression", "4.75", "N"}, Array.ConvertAll(row.Cells.Cast(Of DataGridViewCell).ToArray(), Function(c) CStr(c.Value)))
+            Assert.Equal({"1", "Compression", "4.75", "N"}, Gui.Cells(form, 0))
             Assert.Equal("Max : 4.7500N", form.MaxLabel.Text)
         End Using
     End Sub

@@ -81,6 +81,11 @@ Public Module Gui
         timer.Start()
     End Sub
 
+    ''' <summary>The texts of a row of the data table.</summary>
+    Public Function Cells(form As Form1, row As Integer) As String()
+        Return Array.ConvertAll(form.DataGridView1.Rows(row).Cells.Cast(Of DataGridViewCell).ToArray(), Function(c) CStr(c.Value))
+    End Function
+
     Public Function TempFile(name As String) As String
         Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "valsara-tests")
         IO.Directory.CreateDirectory(folder)

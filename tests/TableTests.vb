@@ -3,10 +3,6 @@
 ''' </summary>
 Public Class TableTests
 
-    Private Shared Function Cells(form As Form1, row As Integer) As String()
-        Return Array.ConvertAll(form.DataGridView1.Rows(row).Cells.Cast(Of DataGridViewCell).ToArray(), Function(c) CStr(c.Value))
-    End Function
-
     ''' <summary>Opens a .D file, typed by hand, through File > Open.</summary>
     Private Shared Function Opened(data As String) As Form1
         Dim path As String = Gui.TempFile("typed.D")
@@ -83,7 +79,7 @@ Public Class TableTests
             Assert.Equal(1, form.Chart1.Series(0).Points.Count)
         End Using
         Using form As Form1 = Opened(IO.File.ReadAllText(path))
-            Assert.Equal({"2", "Compression", "3.1", "N"}, Cells(form, 1))
+            Assert.Equal({"2", "Compression", "3.1", "N"}, Gui.Cells(form, 1))
             Assert.Equal("Max : 5.2000N", form.MaxLabel.Text)
         End Using
     End Sub
