@@ -120,11 +120,13 @@ Public Class GaugeTests
     <Fact>
     Public Sub ReceiveFromPrintButtonAddsTheReading()
         Using gauge As New GaugeStandIn(), form As Form1 = Connected(gauge)
+            Dim waiting As String = ""
             Gui.After(1000, Sub()
-                                Assert.Equal("Stop Waiting", form.ToolStripButton7.Text)
+                                waiting = form.ToolStripButton7.Text
                                 gauge.PressPrint("-4.75")
                             End Sub)
             form.ToolStripButton7.PerformClick()
+            Assert.Equal("Stop Waiting", waiting)
             Assert.Equal({"1", "Compression", "4.75", "N"}, Gui.Cells(form, 0))
             Assert.Equal("Max : 4.7500N", form.MaxLabel.Text)
         End Using

@@ -1,5 +1,3 @@
-Imports System.Windows.Forms.DataVisualization.Charting
-
 ''' <summary>
 ''' The graph's controls, the languages, the view toggles and the stored settings.
 ''' </summary>
