@@ -328,6 +328,7 @@ Partial Public Class Form1
                 DataGridView1.Rows(i).DefaultCellStyle.BackColor = Color.White
             Next
         End If
+        DataGridView1.Invalidate()
     End Sub
 
     Private Sub DataGridView1_Resize(sender As Object, e As EventArgs) Handles DataGridView1.Resize

@@ -210,7 +210,11 @@ Partial Class Form1
         Me.ToolStripMenuItem11.DropDownItems.AddRange(New ToolStripItem() {Me.ExportDataTableToExcellToolStripMenuItem, Me.ExportDataTableToTextFileToolStripMenuItem})
         Me.GraphToolStripMenuItem1.DropDownItems.AddRange(New ToolStripItem() {Me.ExportDataLoggerToExcellToolStripMenuItem, Me.ExportDataLoggerToTextFileToolStripMenuItem1, Me.SavePictureToolStripMenuItem})
         Me.EditToolStripMenuItem.DropDownItems.AddRange(New ToolStripItem() {Me.ScaleToolStripMenuItem, Me.ToolsToolStripMenuItem, Me.PassFailFunctionToolStripMenuItem, Me.RightMenuToolStripMenuItem})
+        Me.EditToolStripMenuItem.Text = "Edit"
         Me.ScaleToolStripMenuItem.DropDownItems.AddRange(New ToolStripItem() {Me.AutoToolStripMenuItem1, Me.FixToolStripMenuItem})
+        Me.ScaleToolStripMenuItem.Text = "Graph Scale"
+        Me.AutoToolStripMenuItem1.Text = "Auto"
+        Me.FixToolStripMenuItem.Text = "Fix Scale"
         Me.ToolsToolStripMenuItem.Checked = True
         Me.ToolsToolStripMenuItem.Text = "Tools"
         Me.PassFailFunctionToolStripMenuItem.Text = "PassFailFunction"
@@ -309,10 +313,12 @@ Partial Class Form1
         Me.ToolStripTextBox5.Enabled = False
         Me.ToolStripTextBox5.Text = "0"
         Me.ToolStripTextBox5.BackColor = Color.White
+        Me.ToolStripTextBox5.AutoSize = False
         Me.ToolStripTextBox5.Size = New Size(50, 25)
         Me.ToolStripTextBox7.Enabled = False
         Me.ToolStripTextBox7.Text = "0"
         Me.ToolStripTextBox7.BackColor = Color.White
+        Me.ToolStripTextBox7.AutoSize = False
         Me.ToolStripTextBox7.Size = New Size(50, 25)
         Me.ToolStripLabel5.Visible = False
         Me.ToolStripLabel6.Visible = False
@@ -348,12 +354,15 @@ Partial Class Form1
         Me.GroupBox1.Location = New Point(370, 250)
         Me.GroupBox1.Size = New Size(260, 90)
         Me.GroupBox1.Visible = False
+        Me.GroupBox1.Text = "Force Scale"
         Me.TextBox2.Location = New Point(15, 25)
         Me.TextBox2.Size = New Size(230, 20)
         Me.Button1.Location = New Point(15, 55)
         Me.Button1.Size = New Size(110, 26)
+        Me.Button1.Text = "Save"
         Me.Button2.Location = New Point(135, 55)
         Me.Button2.Size = New Size(110, 26)
+        Me.Button2.Text = "Cancal"
         '
         'GroupBox3
         '

@@ -130,6 +130,14 @@ Public Class GraphTests
     End Sub
 
     <Fact>
+    Public Sub StartedInThaiTheEditMenuAndScaleBoxHaveTexts()
+        Using form As Form1 = Gui.OpenForm(1)
+            Assert.Equal("แฟ้ม", form.FileToolStripMenuItem.Text)
+            Assert.DoesNotContain({form.EditToolStripMenuItem.Text, form.ScaleToolStripMenuItem.Text, form.AutoToolStripMenuItem1.Text, form.FixToolStripMenuItem.Text, form.GroupBox1.Text, form.Button1.Text, form.Button2.Text}, Function(text) String.IsNullOrEmpty(text))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TogglesShowTheToolBarAndCheck()
         Using form As Form1 = Gui.OpenForm()
             form.ToolsToolStripMenuItem.PerformClick()

@@ -46,6 +46,7 @@ Public Class TableTests
         Using form As Form1 = Opened("DATA;4;1:Tension:4.9:N/2:Tension:5:N/3:Tension:10:N/4:Tension:10.1:N/")
             form.ToolStripButton9.PerformClick()
             Assert.True(form.ToolStripTextBox5.Enabled And form.ToolStripTextBox7.Enabled And form.ToolStripLabel5.Visible)
+            Assert.Equal({50, 50}, {form.ToolStripTextBox5.Width, form.ToolStripTextBox7.Width})
             form.ToolStripTextBox5.Text = "10"
             form.ToolStripTextBox7.Text = "5"
             Gui.Wait(700)
