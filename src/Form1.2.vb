@@ -45,6 +45,8 @@ Partial Public Class Form1
             Dim nowX, nowY As Double
             Dim dAxisX As Double
             Dim i, j As Double
+            ' When the request that waits for its reply was sent; Date.MinValue while none waits.
+            Dim askT As Date
 
 
             'clear  รองรับการเชื่อมต่อจากเดิม
@@ -159,6 +161,8 @@ Partial Public Class Form1
             NewToolStripMenuItem1.BackColor = Color.Red
 
             nowT = Date.Now 'หาจำนวนวินาที  
+            ' A run stopped before its first reading has lasted 0 s.
+            tempTime = nowT
             _tempcount = 0
 
             SerialPort1.Write("r")
@@ -168,9 +172,13 @@ Partial Public Class Form1
             While _ReadGraphStatus <> 0
                 Try
 
-                    ' One reading is requested per pass. The reply is only read when bytes are
-                    ' already waiting, so it may be collected on a later pass.
-                    SerialPort1.WriteLine("v")
+                    ' One reading is requested at a time: the next request goes once the reply has
+                    ' been read, or when none came within the read timeout. The reply is only read
+                    ' when bytes are already waiting, so it may be collected on a later pass.
+                    If Date.Now.Subtract(askT).TotalMilliseconds > SerialPort1.ReadTimeout Then
+                        SerialPort1.WriteLine("v")
+                        askT = Date.Now
+                    End If
 
                     ' DoEvents keeps the form responsive and lets the STOP click reach PlotGraph
                     ' again. Without it the loop could never be stopped by hand.
@@ -179,6 +187,7 @@ Partial Public Class Form1
                     If SerialPort1.BytesToRead > 0 Then
 
                         tmp = SerialPort1.ReadLine
+                        askT = Date.MinValue
 
                         ' The reading is split into: first 7 characters (sign plus 6-character
                         ' magnitude) and last 4 characters (unit). Example: "-012.34" gives sign
@@ -287,7 +296,7 @@ Partial Public Class Form1
             End While
 
             ' Shows the peak found from the live readings. It is replaced further down by the
-            ' gauge's own peak.
+            ' gauge's own peak when the gauge answers.
             Select Case My.Settings.SettingL
                 Case 0
                     If _direction = 0 Then
@@ -369,15 +378,22 @@ Partial Public Class Form1
             Dim z() As String
 
 
-            ' Asks the gauge for its own stored peak ("p" for tension, "c" for compression) and
-            ' repeats the request until a reply line is waiting. The third space-separated field
-            ' of the reply is taken as the peak value.
+            ' Asks the gauge for its own stored peak ("p" for tension, "c" for compression), one
+            ' request at a time, until a reply comes. The third space-separated field of the reply
+            ' is taken as the peak value; a line without a number there, such as the late reply to a
+            ' reading request, is passed over and the peak asked again. Without a reply within the
+            ' read timeout the peak found from the readings stays.
+            askT = Date.MinValue
             Do While myBool
                 If _direction = 0 Then
-                    SerialPort1.Write("p")
+                    If askT = Date.MinValue Then
+                        SerialPort1.Write("p")
+                        askT = Date.Now
+                    End If
 
                     If SerialPort1.BytesToRead > 0 Then
                         textline = SerialPort1.ReadLine
+                        askT = Date.MinValue
 
                         Dim s As String
                         s = textline
@@ -385,17 +401,26 @@ Partial Public Class Form1
                         Dim Parts() As String = s.Split(WhiteSpace)
                         Dim test(10) As String
 
-                        Dim foo() As String = _tempData(i).Split(CChar(","))
+                        If Parts.Length < 3 OrElse Not IsNumeric(Parts(2)) Then Continue Do
+
+                        ' A run without readings has no sample here; Split takes the empty slot as "".
+                        Dim foo() As String = Microsoft.VisualBasic.Split(_tempData(i), ",")
 
                         MaxF = Parts(2)
                         st = foo(0) & "," & Parts(2)
                         myBool = False
+                    ElseIf Date.Now.Subtract(askT).TotalMilliseconds > SerialPort1.ReadTimeout Then
+                        Exit Do
                     End If
                 Else
-                    SerialPort1.Write("c")
+                    If askT = Date.MinValue Then
+                        SerialPort1.Write("c")
+                        askT = Date.Now
+                    End If
 
                     If SerialPort1.BytesToRead > 0 Then
                         textline = SerialPort1.ReadLine
+                        askT = Date.MinValue
 
                         Dim s As String
                         s = textline
@@ -403,11 +428,16 @@ Partial Public Class Form1
                         Dim Parts() As String = s.Split(WhiteSpace)
                         Dim test(10) As String
 
-                        Dim foo() As String = _tempData(j).Split(CChar(","))
+                        If Parts.Length < 3 OrElse Not IsNumeric(Parts(2)) Then Continue Do
+
+                        ' A run without readings has no sample here; Split takes the empty slot as "".
+                        Dim foo() As String = Microsoft.VisualBasic.Split(_tempData(j), ",")
 
                         MinF = Parts(2)
                         st = foo(0) & ",-" & Parts(2)
                         myBool = False
+                    ElseIf Date.Now.Subtract(askT).TotalMilliseconds > SerialPort1.ReadTimeout Then
+                        Exit Do
                     End If
 
                 End If
@@ -415,7 +445,11 @@ Partial Public Class Form1
             Loop
 
             '================
-            If _direction = 0 Then
+            If myBool Then
+                ' No peak reply: the compression peak of the readings becomes a magnitude, as the
+                ' gauge's would be.
+                MinF = MinF * -1
+            ElseIf _direction = 0 Then
                 ' Overwrites the logged sample at the loop's peak index with the gauge's peak,
                 ' keeping that sample's time. This must happen before i is reused as the redraw
                 ' counter below.

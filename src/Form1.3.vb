@@ -224,6 +224,7 @@ Partial Public Class Form1
                 Case 0
                     DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(1).Value = "Tension"
                 Case 1
+                    DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(1).Value = "แรงดึง"
                 Case 2
                     DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(1).Value = "引張（プル）"
             End Select
@@ -233,6 +234,7 @@ Partial Public Class Form1
                 Case 0
                     DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(1).Value = "Compression"
                 Case 1
+                    DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(1).Value = "แรงกด"
                 Case 2
                     DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(1).Value = "圧縮（プッシュ）"
             End Select
@@ -257,7 +259,7 @@ Partial Public Class Form1
                 ToolStripMenuItem1.Enabled = False
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Critical, " ")
         End Try
     End Sub
 
@@ -406,6 +408,7 @@ Partial Public Class Form1
                                 Case 0
                                     DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(1).Value = "Tension"
                                 Case 1
+                                    DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(1).Value = "แรงดึง"
                                 Case 2
                                     DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(1).Value = "引張（プル）"
                             End Select
@@ -414,6 +417,7 @@ Partial Public Class Form1
                                 Case 0
                                     DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(1).Value = "Compression"
                                 Case 1
+                                    DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(1).Value = "แรงกด"
                                 Case 2
                                     DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(1).Value = "圧縮（プッシュ）"
                             End Select

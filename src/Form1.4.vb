@@ -14,7 +14,9 @@ Partial Public Class Form1
         Dim FileDialog As New OpenFileDialog
         FileDialog.FileName = "*.D"
         FileDialog.Title = "Open"
-        FileDialog.ShowDialog()
+        If FileDialog.ShowDialog() <> DialogResult.OK Then
+            Exit Sub
+        End If
         Try
             Dim myreader As New System.IO.StreamReader(FileDialog.FileName) ' Open File
             sValue = myreader.ReadToEnd
@@ -47,6 +49,7 @@ Partial Public Class Form1
             End If
             TabControl1.SelectTab(1)
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, " ")
         End Try
     End Sub
     Public Sub SaveData()
@@ -70,7 +73,7 @@ Partial Public Class Form1
                 myWriter.Close()
 
             Catch ex As Exception
-
+                MsgBox(ex.Message, MsgBoxStyle.Critical, " ")
             End Try
         End If
     End Sub
@@ -246,10 +249,13 @@ Partial Public Class Form1
             Dim Qaw As DateTime
             Dim Data As String
 
-            Dim Dt1 As DateTime
+            ' Dt1 is when the last line came; more than a second without one ends the download.
+            Dim Dt1 As DateTime = Date.Now
             Dim txt1() As String
 
             Do Until _Wait = 0
+                ' DoEvents lets a second click reach the Else branch below and cancel.
+                Application.DoEvents()
                 Qaw = Date.Now
 
                 If SerialPort1.BytesToRead > 0 Then
@@ -282,12 +288,12 @@ Partial Public Class Form1
                     ' continues after rows already in the table.
                     DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(0).Value = DataGridView1.RowCount
                     If Microsoft.VisualBasic.Left(txt1(1), 1) = "C" Then
-                        ' Only the English and Japanese settings write a direction text here.
                         Select Case My.Settings.SettingL
                             Case 0
                                 DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(1).Value = "Compression"
 
-                               
+                            Case 1
+                                DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(1).Value = "แรงกด"
                             Case 2
                                 DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(1).Value = "圧縮（プッシュ）"
                         End Select
@@ -295,6 +301,8 @@ Partial Public Class Form1
                         Select Case My.Settings.SettingL
                             Case 0
                                 DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(1).Value = "Tension"
+                            Case 1
+                                DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(1).Value = "แรงดึง"
                             Case 2
                                 DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(1).Value = "引張（プル）"
                         End Select
@@ -316,7 +324,7 @@ Partial Public Class Form1
                         TabControl1.TabPages(1).Text = "データ(" & DataGridView1.RowCount & ")"
                 End Select
 
-                If Dt1.Subtract(Qaw).TotalSeconds > 1 Then
+                If Qaw.Subtract(Dt1).TotalSeconds > 1 Then
                     _Wait = 0
                     Exit Do
                 End If

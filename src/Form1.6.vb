@@ -62,6 +62,7 @@ Partial Public Class Form1
                 writetext.Write(mData)
                 writetext.Close()
             Catch ex As System.Exception
+                MsgBox(ex.Message, MsgBoxStyle.Critical, " ")
             End Try
 
 
@@ -86,7 +87,7 @@ Partial Public Class Form1
                     dialog.FileName = "DataTable" & ".txt"
                     dialog.Title = "Save"
                 Case 1
-                    mData += "ลำดับ" + vbTab + "ทิศทาง" + vbTab + "แรง" + vbTab + "หน่วย" & vbCrLf
+                    mData += "ลำดับ" + vbTab + "ทิศทาง" + vbTab + "แรง" + vbTab + "หน่วย" + vbTab + "ผ่าน/ไม่ผ่าน" & vbCrLf
                     dialog.FileName = "ข้อมูล.txt"
                     dialog.Title = "บันทึก"
                 Case 2
@@ -140,6 +141,7 @@ Partial Public Class Form1
                 writetext.Write(mData)
                 writetext.Close()
             Catch ex As System.Exception
+                MsgBox(ex.Message, MsgBoxStyle.Critical, " ")
             End Try
 
 

@@ -55,6 +55,7 @@ Partial Public Class Form1
             ' On an empty grid Rows(0) throws, so execution jumps to the Catch and zeros are
             ' shown.
             min = DataGridView1.Rows(0).Cells(2).Value
+            max = min
             For i = 0 To DataGridView1.RowCount - 1
 
                 If DataGridView1.Rows(i).Cells(2).Value > max Then

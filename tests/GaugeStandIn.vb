@@ -20,6 +20,11 @@ Public Class GaugeStandIn
         _process.StandardInput.Flush()
     End Sub
 
+    ''' <summary>Makes the gauge fall silent, as one that hangs or whose cable is pulled, or speak again.</summary>
+    Public Sub Pause(Optional silent As Boolean = True)
+        Process.Start("kill", If(silent, "-STOP ", "-CONT ") & _process.Id).WaitForExit()
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         _process.Kill()
         _process.WaitForExit()

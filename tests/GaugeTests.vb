@@ -114,6 +114,73 @@ Public Class GaugeTests
             Assert.Equal("Data(3)", form.TabControl1.TabPages(1).Text)
             Assert.Equal("Max : 12.5000N", form.MaxLabel.Text)
             Assert.Equal("Download from memory", form.ToolStripButton6.Text)
+
+            form.ไทยToolStripMenuItem.PerformClick()
+            message = Gui.Answer(" ", "")
+            form.ToolStripButton6.PerformClick()
+            Gui.Finish(message)
+            Assert.Equal({"แรงดึง", "แรงกด"}, {Gui.Cells(form, 0)(1), Gui.Cells(form, 1)(1)})
+        End Using
+    End Sub
+
+    ''' <summary>Should the download wait on, the gauge speaks again after a while and the download ends late.</summary>
+    <Fact>
+    Public Sub DownloadEndsWhenTheGaugeIsSilent()
+        Using gauge As New GaugeStandIn("--memory", """T 12.5"""), form As Form1 = Connected(gauge)
+            gauge.Pause()
+            Task.Delay(8000).ContinueWith(Sub(t) gauge.Pause(False))
+            Dim message As Task = Gui.Answer(" ", "")
+            Dim started As Date = Date.Now
+            form.ToolStripButton6.PerformClick()
+            Assert.InRange((Date.Now - started).TotalSeconds, 0, 6)
+            Assert.Equal(0, form.DataGridView1.RowCount)
+            Assert.Equal("Download from memory", form.ToolStripButton6.Text)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The gauge is silent until the run is stopped, and then answers: the late reply to a reading
+    ''' request is passed over, and the peak reply is shown.
+    ''' </summary>
+    <Fact>
+    Public Sub RunStoppedBeforeAnyReadingShowsTheGaugesPeak()
+        Using gauge As New GaugeStandIn(), form As Form1 = Connected(gauge)
+            gauge.Pause()
+            Gui.After(1500, Sub()
+                                form.NewToolStripMenuItem1.PerformClick()
+                                Task.Delay(300).ContinueWith(Sub(t) gauge.Pause(False))
+                            End Sub)
+            form.NewToolStripMenuItem1.PerformClick()
+            Assert.Equal("Data Logger : 0 set", form.Chart1.Series(4).Name)
+            Assert.StartsWith("Peak Tension : ", form.Chart1.Series(1).Name)
+            Assert.NotEqual("Peak Tension : 0 ", form.Chart1.Series(1).Name)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A gauge that falls silent before STOP leaves the peak of the readings, with the sign that
+    ''' its direction shows. Should the run wait on, the gauge speaks again after a while.
+    ''' </summary>
+    <Theory>
+    <InlineData("100", "Peak Tension : ")>
+    <InlineData("-100", "Peak Compression : ")>
+    Public Sub RunEndsWhenTheGaugeFallsSilent(test As String, peak As String)
+        Using gauge As New GaugeStandIn("--tests", test), form As Form1 = Connected(gauge)
+            If test.StartsWith("-") Then form.TensionToolStripMenuItem.PerformClick()
+            Dim stopped As Date
+            Gui.After(1000, Sub()
+                                gauge.Pause()
+                                Task.Delay(6000).ContinueWith(Sub(t) gauge.Pause(False))
+                                stopped = Date.Now
+                                form.NewToolStripMenuItem1.PerformClick()
+                            End Sub)
+            form.NewToolStripMenuItem1.PerformClick()
+            Assert.InRange((Date.Now - stopped).TotalSeconds, 0, 3)
+            Dim forces As IEnumerable(Of Double) = form.Chart1.Series(0).Points.Select(Function(p) p.YValues(0))
+            Dim extreme As Double = If(test.StartsWith("-"), forces.Min(), forces.Max())
+            Assert.Equal(peak & extreme & " N   ", form.Chart1.Series(1).Name)
+            form.ToolStripMenuItem2.PerformClick()
+            Assert.Equal(CStr(Math.Abs(extreme)), Gui.Cells(form, 0)(2))
         End Using
     End Sub
 

@@ -18,17 +18,17 @@ Public Module Gui
 
     ''' <summary>
     ''' Once a window with this title shows, types the text into it and presses the key, and again
-    ''' while it stays open.
+    ''' while it stays open; the task's result tells whether it showed.
     ''' </summary>
-    Public Function Answer(title As String, text As String, Optional key As String = "Return") As Task
+    Public Function Answer(title As String, text As String, Optional key As String = "Return") As Task(Of Boolean)
         Return Task.Run(
-            Sub()
+            Function()
                 Dim until As Date = Date.Now.AddSeconds(30)
                 Dim tries As Integer
                 Do Until Date.Now > until
                     Dim window As String = Xdotool("search", "--onlyvisible", "--name", "^" & title & "$")
                     If window = "" Then
-                        If tries > 0 Then Return
+                        If tries > 0 Then Return True
                     Else
                         Threading.Thread.Sleep(800)
                         Xdotool("windowfocus", window.Split(CChar(vbLf))(0))
@@ -41,7 +41,8 @@ Public Module Gui
                     End If
                     Threading.Thread.Sleep(300)
                 Loop
-            End Sub)
+                Return tries > 0
+            End Function)
     End Function
 
     ''' <summary>Lets the form run until the dialog's answer is done.</summary>
@@ -84,6 +85,18 @@ Public Module Gui
     ''' <summary>The texts of a row of the data table.</summary>
     Public Function Cells(form As Form1, row As Integer) As String()
         Return Array.ConvertAll(form.DataGridView1.Rows(row).Cells.Cast(Of DataGridViewCell).ToArray(), Function(c) CStr(c.Value))
+    End Function
+
+    ''' <summary>A file that can't be written, not even by root.</summary>
+    Public Const Unwritable As String = "/proc/valsara.txt"
+
+    ''' <summary>Saves through the dialog that the action opens, and tells whether a message box followed.</summary>
+    Public Function SaveFails(action As Action) As Boolean
+        Dim message As Task(Of Boolean) = Answer(" ", "")
+        Dim dialog As Task = Answer("Save", Unwritable)
+        action()
+        Finish(dialog)
+        Return message.Result
     End Function
 
     Public Function TempFile(name As String) As String

@@ -31,6 +31,12 @@ Public Class TableTests
             Assert.Equal("Max : 0 N | Min : 0 N | Avg : 0 N | SD : 0 N | COV : 0 %", Statistics(form))
             form.ToolStripButton1.PerformClick()
             Assert.Equal("Data(0)", form.TabControl1.TabPages(1).Text)
+
+            form.DataGridView1.Rows.Add(1, "Compression", -5, "N")
+            form.DataGridView1.Rows.Add(2, "Compression", -3, "N")
+            form.DataGridView1.Rows.Add(3, "Compression", -4, "N")
+            form.ToolStripButton1.PerformClick()
+            Assert.StartsWith("Max : -3.0000N | Min : -5.0000N", Statistics(form))
         End Using
     End Sub
 
@@ -86,7 +92,7 @@ Public Class TableTests
     End Sub
 
     <Fact>
-    Public Sub CancelledSaveWritesNothing()
+    Public Sub CancelledSaveWritesNothingAndAFailedOneSaysSo()
         Using form As Form1 = Gui.OpenForm()
             form.DataGridView1.Rows.Add(1, "Tension", 5.2, "N")
             IO.File.Delete("DATA.D")
@@ -94,6 +100,7 @@ Public Class TableTests
             form.SaveToolStripMenuItem.PerformClick()
             Gui.Finish(dialog)
             Assert.False(IO.File.Exists("DATA.D"))
+            Assert.True(Gui.SaveFails(Sub() form.SaveToolStripMenuItem.PerformClick()))
         End Using
     End Sub
 
@@ -111,6 +118,7 @@ Public Class TableTests
                           "No" & vbTab & "Direction" & vbTab & "Force" & vbTab & "Unit" & vbTab & "P/F",
                           "1" & vbTab & "Tension" & vbTab & "5" & vbTab & "N" & vbTab & "Pass",
                           "2" & vbTab & "Tension" & vbTab & "12" & vbTab & "N" & vbTab & "Fail"}, IO.File.ReadAllLines(path))
+            Assert.True(Gui.SaveFails(Sub() form.ToolStripButton8.PerformClick()))
         End Using
     End Sub
 
@@ -138,6 +146,7 @@ Public Class TableTests
             Assert.Equal(form.Chart1.Series(0).Points.Count + 1, lines.Length)
             Dim peak As String() = lines.First(Function(l) l.EndsWith(vbTab & "100.00")).Split(vbTab)
             Assert.Equal(form.Chart1.Series(0).Points.First(Function(p) p.YValues(0) = 100).XValue, CDbl(peak(1)))
+            Assert.True(Gui.SaveFails(Sub() form.ExportDataLoggerToTextFileToolStripMenuItem.PerformClick()))
         End Using
     End Sub
 

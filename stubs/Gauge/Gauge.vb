@@ -31,7 +31,8 @@ Module Gauge
     End Function
 
     Private Const ReadWrite As Integer = 2, NoControllingTerminal As Integer = &H100
-    ' The gauge reports at most twenty times a second; requests that come faster are dropped.
+    ' The gauge reports at most twenty times a second: a request that comes sooner waits for its turn,
+    ' and requests that come while one waits are dropped.
     Private ReadOnly Pace As TimeSpan = TimeSpan.FromMilliseconds(50)
     ' A test's force rises to its peak in this time and falls back to 0 in the same time again.
     Private Const RiseSeconds As Double = 1.5
@@ -44,6 +45,7 @@ Module Gauge
     Private _peak As Double
     Private _started As Date = Date.MinValue
     Private _lastAnswer As Date = Date.MinValue
+    Private _waiting As Char
 
     Sub Main(args As String())
         For i As Integer = 0 To args.Length - 2 Step 2
@@ -64,14 +66,16 @@ Module Gauge
 
         Dim keys As New Thread(AddressOf PrintKey) With {.IsBackground = True}
         keys.Start()
+        Dim answering As New Thread(AddressOf AnswerInTurn) With {.IsBackground = True}
+        answering.Start()
         ' The first answers must come as fast as a gauge's, so their code is made ready before the port opens.
         For Each request As Char In "!vpc"
             Reply(request)
         Next
         Answer("!"c)
-        _lastAnswer = Date.MinValue
         Dim warmUp(255) As Byte
         read(slave, warmUp, New IntPtr(warmUp.Length))
+        _lastAnswer = Date.MinValue
 
         Dim link As String = Path.Combine(GetOption("folder", "."), GetOption("port", "COM3"))
         File.Delete(link)
@@ -132,10 +136,23 @@ Module Gauge
                 ' The end carries no line end: the program ends the download on the read that fails.
                 Send("END")
             Case "!"c, "v"c, "p"c, "c"c
-                If Date.Now - _lastAnswer < Pace Then Return
-                _lastAnswer = Date.Now
-                Send(Reply(request))
+                SyncLock _lock
+                    If _waiting = ChrW(0) Then _waiting = request
+                End SyncLock
         End Select
+    End Sub
+
+    Private Sub AnswerInTurn()
+        Do
+            Thread.Sleep(2)
+            SyncLock _lock
+                If _waiting <> ChrW(0) AndAlso Date.Now - _lastAnswer >= Pace Then
+                    _lastAnswer = Date.Now
+                    Send(Reply(_waiting))
+                    _waiting = ChrW(0)
+                End If
+            End SyncLock
+        Loop
     End Sub
 
     Private Function Reply(request As Char) As String
