@@ -8,7 +8,7 @@ mkdir -p "$stubs/bin"
 [ "$stubs/bin/libptyioctl.so" -nt "$stubs/ptyioctl.c" ] || gcc -shared -fPIC -O2 -o "$stubs/bin/libptyioctl.so" "$stubs/ptyioctl.c" -ldl
 export LD_PRELOAD="$stubs/bin/libptyioctl.so"
 if ! lpstat -d 2>/dev/null | grep -q "system default destination:"; then
-  pgrep -x cupsd >/dev/null || cupsd </dev/null
+  lpstat -r 2>/dev/null | grep -q "is running" || cupsd </dev/null
   for i in $(seq 50); do lpstat -r 2>/dev/null | grep -q "is running" && break; sleep 0.2; done
   lpadmin -p PDF -v cups-pdf:/ -E -m lsb/usr/cups-pdf/CUPS-PDF_noopt.ppd
   lpadmin -d PDF
