@@ -50,7 +50,7 @@ Partial Public Class Form1
                 Me.ToolStripLabel1.Text = "合計 : " & Me.DataGridView1.RowCount
                 Me.TabControl1.TabPages.Item(1).Text = "データ(" & Me.DataGridView1.RowCount & ")"
         End Select
-        Dim aaa, bbb, CovNum, max, min, SdNum, i As Double
+        Dim AvgNum, CovNum, max, min, SdNum, i As Double
         Try
             ' On an empty grid Rows(0) throws, so execution jumps to the Catch and zeros are
             ' shown.
@@ -67,15 +67,15 @@ Partial Public Class Form1
                 End If
 
 
-                ' aaa holds the running sum here and becomes the mean after the loop.
-                aaa = aaa + DataGridView1.Rows(i).Cells(2).Value
+                ' AvgNum holds the running sum here and becomes the mean after the loop.
+                AvgNum = AvgNum + DataGridView1.Rows(i).Cells(2).Value
 
             Next
 
-            aaa = aaa / DataGridView1.RowCount
+            AvgNum = AvgNum / DataGridView1.RowCount
             '-------------------------Sd
             For i = 0 To DataGridView1.RowCount - 1
-                SdNum = SdNum + (CDbl(DataGridView1.Rows(i).Cells(2).Value) - aaa) ^ 2
+                SdNum = SdNum + (CDbl(DataGridView1.Rows(i).Cells(2).Value) - AvgNum) ^ 2
             Next
 
 
@@ -84,26 +84,25 @@ Partial Public Class Form1
             ' 3 = 2.6667, and its square root is 1.6330.
             SdNum = SdNum / DataGridView1.RowCount
             SdNum = SdNum ^ (1 / 2)
-            bbb = SdNum
             ' Coefficient of variation as a percent. With the example above, 1.6330 / 4 * 100 =
             ' 40.8248.
-            CovNum = (bbb / aaa) * 100
+            CovNum = (SdNum / AvgNum) * 100
             Select Case My.Settings.SettingL
                 Case 0
                     ' Label3.Text is appended as the unit, and every figure is shown with four
                     ' decimals.
                     Me.MaxLabel.Text = "Max : " & FormatNumber(max, 4) & Me.Label3.Text
                     Me.MinLabel.Text = "Min : " & FormatNumber(min, 4) & Me.Label3.Text
-                    Me.AvgLabel.Text = "Avg : " & FormatNumber(aaa, 4) & Me.Label3.Text
-                    Me.SdLabel.Text = "SD : " & FormatNumber(bbb, 4) & Me.Label3.Text
+                    Me.AvgLabel.Text = "Avg : " & FormatNumber(AvgNum, 4) & Me.Label3.Text
+                    Me.SdLabel.Text = "SD : " & FormatNumber(SdNum, 4) & Me.Label3.Text
                     Me.CovLabel.Text = "COV : " & FormatNumber(CovNum, 4) & "%"
                 Case 1
 
                 Case 2
                     Me.MaxLabel.Text = "最大値 : " & FormatNumber(max, 4) & Me.Label3.Text
                     Me.MinLabel.Text = "最小値 : " & FormatNumber(min, 4) & Me.Label3.Text
-                    Me.AvgLabel.Text = "平均値 : " & FormatNumber(aaa, 4) & Me.Label3.Text
-                    Me.SdLabel.Text = "標準偏差 : " & FormatNumber(bbb, 4) & Me.Label3.Text
+                    Me.AvgLabel.Text = "平均値 : " & FormatNumber(AvgNum, 4) & Me.Label3.Text
+                    Me.SdLabel.Text = "標準偏差 : " & FormatNumber(SdNum, 4) & Me.Label3.Text
                     Me.CovLabel.Text = "変動係数 : " & FormatNumber(CovNum, 4) & "%"
             End Select
         Catch ex As Exception
