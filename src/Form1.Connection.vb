@@ -16,19 +16,18 @@ Partial Public Class Form1
         ' ConnectGauge toggles. While _ConnectStatus is 0 it scans for a gauge; otherwise it
         ' closes the port and resets the display to the disconnected state.
         If _ConnectStatus = 0 Then
-            Dim Datarrr, ss1, ss2 As String
+            Dim reply As String
             Dim words() As String
 
             ' Probes COM1 to COM255 at 38400 baud, 8 data bits, no parity, one stop bit. The first
             ' port that answers with an identity line becomes the connection, and the scan stops
             ' there.
             For i As Integer = 1 To 255
-                Dim AA As String = "COM" & i
                 With SerialPort1
                     ' PortName cannot be changed while the port is open. It is closed first, so an
                     ' earlier open port or connection is dropped before the next probe.
                     .Close()
-                    .PortName = AA
+                    .PortName = "COM" & i
                     .DataBits = 8
                     .StopBits = IO.Ports.StopBits.One
                     .Parity = IO.Ports.Parity.None
@@ -47,15 +46,13 @@ Partial Public Class Form1
                         ' fields are swallowed here, so polling of the same port goes on.
                         Try
                             If SerialPort1.BytesToRead > 0 Then
-                                Datarrr = SerialPort1.ReadLine
-                                ss2 = Microsoft.VisualBasic.Left(Datarrr, 3)
-                                If ss2 = "DFS" Then
-                                    words = Datarrr.Split(New [Char]() {" "})
+                                reply = SerialPort1.ReadLine
+                                If Microsoft.VisualBasic.Left(reply, 3) = "DFS" Then
+                                    words = reply.Split(New [Char]() {" "})
                                     _Model = words(0)
-                                    Dim aa1 As Integer = words(1).Length
                                     ' The last character of the second field is dropped, so "500N"
                                     ' gives a capacity of "500".
-                                    _Capacity = Microsoft.VisualBasic.Left(words(1), aa1 - 1)
+                                    _Capacity = Microsoft.VisualBasic.Left(words(1), words(1).Length - 1)
                                     _SN = words(2)
                                     _Firmware = words(3)
                                     _ConnectStatus = 1
@@ -367,7 +364,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ToolStripButton7_Click(sender As Object, e As EventArgs) Handles ToolStripButton7.Click
-        Dim aa As String
+        Dim received As String
         Dim words() As String = New String(10) {}
         If _WaitingReceive = 0 Then
             Select Case My.Settings.SettingL
@@ -381,7 +378,7 @@ Partial Public Class Form1
                 ' Bytes already pending are discarded, so only a line that arrives after this
                 ' click is taken as the device's record.
                 Do While SerialPort1.BytesToRead <> 0
-                    aa = SerialPort1.ReadByte
+                    SerialPort1.ReadByte()
                 Loop
             Catch ex As Exception
                 ' Draining failed, so the port is unusable. With _ConnectStatus still 1,
@@ -396,11 +393,11 @@ Partial Public Class Form1
                 Application.DoEvents()
                 Try
                     If SerialPort1.BytesToRead > 0 Then
-                        aa = SerialPort1.ReadLine
+                        received = SerialPort1.ReadLine
                         ' The device line is tab-separated. Field 0 is the value and field 1 the
                         ' unit; field 2 starting with "Live T" marks tension, and anything else is
                         ' treated as compression.
-                        words = aa.Split(New [Char]() {vbTab})
+                        words = received.Split(New [Char]() {vbTab})
                         DataGridView1.Rows.Add()
                         DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(0).Value = DataGridView1.RowCount
                         If Microsoft.VisualBasic.Left(words(2), 6) = "Live T" Then
