@@ -30,12 +30,12 @@ Partial Public Class Form1
     ''' </summary>
     Public Sub PlotGraph()
         If _ReadGraphStatus = 0 Then
-            Dim LL As Double
+            Dim CapacityInUnit As Double
             Dim LimitForce As Double
             Dim MaxF, MinF As Double
-            Dim st As String
+            Dim peakData As String
 
-            Dim PlotDataX(10) As String
+            Dim ReadingParts(10) As String
             Dim tmp As String
             Dim nowT As Date
             Dim dataForce As Double
@@ -54,7 +54,7 @@ Partial Public Class Form1
                 ' Drains bytes left from an earlier session so the next ReadLine gets a fresh
                 ' reply. A failure here reconnects and abandons this start.
                 Do Until SerialPort1.BytesToRead = 0
-                    tmp = SerialPort1.ReadByte
+                    SerialPort1.ReadByte()
                 Loop
             Catch ex As Exception
                 ConnectGauge()
@@ -69,33 +69,33 @@ Partial Public Class Form1
                 textline = SerialPort1.ReadLine
                 ' The last four characters of the "v" reply are the unit field. The branches
                 ' convert _Capacity from newtons into that unit, and 1% of it becomes the
-                ' auto-stop threshold. If no branch matches, or the read throws, LL and LimitForce
-                ' stay 0, so any peak above 0 arms auto-stop.
+                ' auto-stop threshold. If no branch matches, or the read throws, CapacityInUnit and
+                ' LimitForce stay 0, so any peak above 0 arms auto-stop.
                 _Unit = Microsoft.VisualBasic.Right(textline, 4)
                 If Microsoft.VisualBasic.Left(_Unit, 2) = "mN" Then
-                    LL = _Capacity * 1000
-                    LimitForce = LL * 0.01
+                    CapacityInUnit = _Capacity * 1000
+                    LimitForce = CapacityInUnit * 0.01
                 ElseIf Microsoft.VisualBasic.Left(_Unit, 1) = "N" Then
-                    LL = _Capacity
-                    LimitForce = LL * 0.01
+                    CapacityInUnit = _Capacity
+                    LimitForce = CapacityInUnit * 0.01
                 ElseIf Microsoft.VisualBasic.Left(_Unit, 3) = " gf" Then
-                    LL = _Capacity * 101.971621298
-                    LimitForce = LL * 0.01
+                    CapacityInUnit = _Capacity * 101.971621298
+                    LimitForce = CapacityInUnit * 0.01
                 ElseIf Microsoft.VisualBasic.Left(_Unit, 3) = "gf " Then
-                    LL = _Capacity * 101.971621298
-                    LimitForce = LL * 0.01
+                    CapacityInUnit = _Capacity * 101.971621298
+                    LimitForce = CapacityInUnit * 0.01
                 ElseIf Microsoft.VisualBasic.Left(_Unit, 3) = "kgf" Then
-                    LL = _Capacity * 0.101971621
-                    LimitForce = LL * 0.01
+                    CapacityInUnit = _Capacity * 0.101971621
+                    LimitForce = CapacityInUnit * 0.01
                 ElseIf Microsoft.VisualBasic.Left(_Unit, 3) = "ozf" Then
-                    LL = _Capacity * 3.59694309
-                    LimitForce = LL * 0.01
+                    CapacityInUnit = _Capacity * 3.59694309
+                    LimitForce = CapacityInUnit * 0.01
                 ElseIf Microsoft.VisualBasic.Left(_Unit, 3) = "lbf" Then
-                    LL = _Capacity * 0.224808943
-                    LimitForce = LL * 0.01
+                    CapacityInUnit = _Capacity * 0.224808943
+                    LimitForce = CapacityInUnit * 0.01
                 ElseIf Microsoft.VisualBasic.Left(_Unit, 2) = "kN" Then
-                    LL = _Capacity / 1000
-                    LimitForce = LL * 0.01
+                    CapacityInUnit = _Capacity / 1000
+                    LimitForce = CapacityInUnit * 0.01
                 End If
             Catch ex As Exception
 
@@ -192,18 +192,18 @@ Partial Public Class Form1
                         ' The reading is split into: first 7 characters (sign plus 6-character
                         ' magnitude) and last 4 characters (unit). Example: "-012.34" gives sign
                         ' "-", magnitude "012.34", force -12.34.
-                        PlotDataX(0) = Microsoft.VisualBasic.Left(tmp, 7)
-                        PlotDataX(1) = Microsoft.VisualBasic.Left(PlotDataX(0), 1)
-                        PlotDataX(2) = Microsoft.VisualBasic.Right(PlotDataX(0), 6)
-                        PlotDataX(3) = Microsoft.VisualBasic.Right(tmp, 4)
+                        ReadingParts(0) = Microsoft.VisualBasic.Left(tmp, 7)
+                        ReadingParts(1) = Microsoft.VisualBasic.Left(ReadingParts(0), 1)
+                        ReadingParts(2) = Microsoft.VisualBasic.Right(ReadingParts(0), 6)
+                        ReadingParts(3) = Microsoft.VisualBasic.Right(tmp, 4)
 
-                        If PlotDataX(1) = "-" Then
-                            dataForce = PlotDataX(2) * -1
+                        If ReadingParts(1) = "-" Then
+                            dataForce = ReadingParts(2) * -1
                         Else
-                            dataForce = PlotDataX(2)
+                            dataForce = ReadingParts(2)
                         End If
 
-                        Label3.Text = PlotDataX(3)
+                        Label3.Text = ReadingParts(3)
 
 
                         '=======หาเวลา ในหน่วยวินาที  
@@ -301,10 +301,10 @@ Partial Public Class Form1
                 Case 0
                     If _direction = 0 Then
                         _Maxforce = MaxF
-                        Chart1.Series(1).Name = "Peak Tension : " & MaxF & " " & PlotDataX(3)
+                        Chart1.Series(1).Name = "Peak Tension : " & MaxF & " " & ReadingParts(3)
                     Else
                         _Maxforce = MinF
-                        Chart1.Series(1).Name = "Peak Compression : " & MinF & " " & PlotDataX(3)
+                        Chart1.Series(1).Name = "Peak Compression : " & MinF & " " & ReadingParts(3)
                     End If
 
                     Chart1.Series(2).Name = "All Time : " & FormatNumber(tempTime.Subtract(nowT).TotalSeconds, 2) & " sec"
@@ -317,10 +317,10 @@ Partial Public Class Form1
                 Case 1
                     If _direction = 0 Then
                         _Maxforce = MaxF
-                        Chart1.Series(1).Name = "แรงดึงสูงสุด : " & MaxF & " " & PlotDataX(3)
+                        Chart1.Series(1).Name = "แรงดึงสูงสุด : " & MaxF & " " & ReadingParts(3)
                     Else
                         _Maxforce = MinF
-                        Chart1.Series(1).Name = "แรงกดสูงสุด : " & MinF & " " & PlotDataX(3)
+                        Chart1.Series(1).Name = "แรงกดสูงสุด : " & MinF & " " & ReadingParts(3)
                     End If
 
                     Chart1.Series(2).Name = "ระยะเวลาทั้งหมด : " & FormatNumber(tempTime.Subtract(nowT).TotalSeconds, 2) & " วินาที"
@@ -332,10 +332,10 @@ Partial Public Class Form1
                 Case 2
                     If _direction = 0 Then
                         _Maxforce = MaxF
-                        Chart1.Series(1).Name = "引張（プル）ピークホールド : " & MaxF & " " & PlotDataX(3)
+                        Chart1.Series(1).Name = "引張（プル）ピークホールド : " & MaxF & " " & ReadingParts(3)
                     Else
                         _Maxforce = MinF
-                        Chart1.Series(1).Name = "圧縮（プッシュ）ピークホールド : " & MinF & " " & PlotDataX(3)
+                        Chart1.Series(1).Name = "圧縮（プッシュ）ピークホールド : " & MinF & " " & ReadingParts(3)
                     End If
 
                     Chart1.Series(2).Name = "経過時間 : " & FormatNumber(tempTime.Subtract(nowT).TotalSeconds, 2) & " 秒"
@@ -347,7 +347,7 @@ Partial Public Class Form1
 
             End Select
 
-            _UnitGraph = PlotDataX(3)
+            _UnitGraph = ReadingParts(3)
 
             NewToolStripMenuItem1.BackColor = Color.GreenYellow
             ToolStripMenuItem2.Enabled = True
@@ -365,18 +365,15 @@ Partial Public Class Form1
 
             Do While SerialPort1.BytesToRead > 0
                 '------Clear Buffer
-                tmp = SerialPort1.ReadExisting
+                SerialPort1.ReadExisting()
             Loop
             '=========ตรงนี้สามาถหา Force สูงสุด ได้ มาใส่ Max Force
 
-            Dim myBool As Boolean
-            myBool = True
+            Dim waitingPeak As Boolean
+            waitingPeak = True
 
             '==================================
             'เงื่อนไข หาค่า Max ได้จาก ค่าด้านล่าง
-
-            Dim z() As String
-
 
             ' Asks the gauge for its own stored peak ("p" for tension, "c" for compression), one
             ' request at a time, until a reply comes. The third space-separated field of the reply
@@ -384,7 +381,7 @@ Partial Public Class Form1
             ' reading request, is passed over and the peak asked again. Without a reply within the
             ' read timeout the peak found from the readings stays.
             askT = Date.MinValue
-            Do While myBool
+            Do While waitingPeak
                 If _direction = 0 Then
                     If askT = Date.MinValue Then
                         SerialPort1.Write("p")
@@ -395,20 +392,17 @@ Partial Public Class Form1
                         textline = SerialPort1.ReadLine
                         askT = Date.MinValue
 
-                        Dim s As String
-                        s = textline
                         Dim WhiteSpace() As Char = {CChar(" ")}
-                        Dim Parts() As String = s.Split(WhiteSpace)
-                        Dim test(10) As String
+                        Dim Parts() As String = textline.Split(WhiteSpace)
 
                         If Parts.Length < 3 OrElse Not IsNumeric(Parts(2)) Then Continue Do
 
                         ' A run without readings has no sample here; Split takes the empty slot as "".
-                        Dim foo() As String = Microsoft.VisualBasic.Split(_tempData(i), ",")
+                        Dim sample() As String = Microsoft.VisualBasic.Split(_tempData(i), ",")
 
                         MaxF = Parts(2)
-                        st = foo(0) & "," & Parts(2)
-                        myBool = False
+                        peakData = sample(0) & "," & Parts(2)
+                        waitingPeak = False
                     ElseIf Date.Now.Subtract(askT).TotalMilliseconds > SerialPort1.ReadTimeout Then
                         Exit Do
                     End If
@@ -422,20 +416,17 @@ Partial Public Class Form1
                         textline = SerialPort1.ReadLine
                         askT = Date.MinValue
 
-                        Dim s As String
-                        s = textline
                         Dim WhiteSpace() As Char = {CChar(" ")}
-                        Dim Parts() As String = s.Split(WhiteSpace)
-                        Dim test(10) As String
+                        Dim Parts() As String = textline.Split(WhiteSpace)
 
                         If Parts.Length < 3 OrElse Not IsNumeric(Parts(2)) Then Continue Do
 
                         ' A run without readings has no sample here; Split takes the empty slot as "".
-                        Dim foo() As String = Microsoft.VisualBasic.Split(_tempData(j), ",")
+                        Dim sample() As String = Microsoft.VisualBasic.Split(_tempData(j), ",")
 
                         MinF = Parts(2)
-                        st = foo(0) & ",-" & Parts(2)
-                        myBool = False
+                        peakData = sample(0) & ",-" & Parts(2)
+                        waitingPeak = False
                     ElseIf Date.Now.Subtract(askT).TotalMilliseconds > SerialPort1.ReadTimeout Then
                         Exit Do
                     End If
@@ -445,7 +436,7 @@ Partial Public Class Form1
             Loop
 
             '================
-            If myBool Then
+            If waitingPeak Then
                 ' No peak reply: the compression peak of the readings becomes a magnitude, as the
                 ' gauge's would be.
                 MinF = MinF * -1
@@ -453,9 +444,9 @@ Partial Public Class Form1
                 ' Overwrites the logged sample at the loop's peak index with the gauge's peak,
                 ' keeping that sample's time. This must happen before i is reused as the redraw
                 ' counter below.
-                _tempData(i) = st
+                _tempData(i) = peakData
             Else
-                _tempData(j) = st
+                _tempData(j) = peakData
             End If
 
             ' The chart is rebuilt from _tempData so the replaced peak value appears on the plot.
@@ -463,14 +454,13 @@ Partial Public Class Form1
 
             '============================================================================
             '----เพื่อ Plot Graph ใหม่ เนื่องจากจากเปลี่ยนค่า max force
-            ReDim z(5)
 
             For i = 0 To _tempcount - 1
 
-                Dim foo() As String = _tempData(i).Split(CChar(","))
+                Dim sample() As String = _tempData(i).Split(CChar(","))
 
-                nowX = foo(0)
-                nowY = foo(1)
+                nowX = sample(0)
+                nowY = sample(1)
                 If _direction = 0 Then
                     If nowY < 0 Then
                         Chart1.Series(0).Points.AddXY(nowX, 0)
@@ -491,26 +481,26 @@ Partial Public Class Form1
                 Case 0
                     If _direction = 0 Then
                         _Maxforce = MaxF
-                        Chart1.Series(1).Name = "Peak Tension : " & MaxF & " " & PlotDataX(3)
+                        Chart1.Series(1).Name = "Peak Tension : " & MaxF & " " & ReadingParts(3)
                     Else
                         _Maxforce = MinF * -1
-                        Chart1.Series(1).Name = "Peak Compression : " & MinF * -1 & " " & PlotDataX(3)
+                        Chart1.Series(1).Name = "Peak Compression : " & MinF * -1 & " " & ReadingParts(3)
                     End If
                 Case 1
                     If _direction = 0 Then
                         _Maxforce = MaxF
-                        Chart1.Series(1).Name = "แรงดึงสูงสุด : " & MaxF & " " & PlotDataX(3)
+                        Chart1.Series(1).Name = "แรงดึงสูงสุด : " & MaxF & " " & ReadingParts(3)
                     Else
                         _Maxforce = MinF * -1
-                        Chart1.Series(1).Name = "แรงกดสูงสุด : " & MinF * -1 & " " & PlotDataX(3)
+                        Chart1.Series(1).Name = "แรงกดสูงสุด : " & MinF * -1 & " " & ReadingParts(3)
                     End If
                 Case 2
                     If _direction = 0 Then
                         _Maxforce = MaxF
-                        Chart1.Series(1).Name = "引張（プル）ピークホールド : " & MaxF & " " & PlotDataX(3)
+                        Chart1.Series(1).Name = "引張（プル）ピークホールド : " & MaxF & " " & ReadingParts(3)
                     Else
                         _Maxforce = MinF * -1
-                        Chart1.Series(1).Name = "圧縮（プッシュ）ピークホールド : " & MinF * -1 & " " & PlotDataX(3)
+                        Chart1.Series(1).Name = "圧縮（プッシュ）ピークホールド : " & MinF * -1 & " " & ReadingParts(3)
                     End If
             End Select
             '============
@@ -578,9 +568,6 @@ Partial Public Class Form1
 
                 ' Clicking any other chart element hides the current point label.
                 If hit.ChartElementType <> ChartElementType.Nothing Then
-                    ' Обычные типы... 
-                    Dim element As String = hit.ChartElementType.ToString
-
                     Chart1.Series(0).Points.Item(_lastpoint).Label = ""
                     Chart1.Series(0).Points.Item(_lastpoint).IsValueShownAsLabel = False
                     Chart1.Series(0).Points.Item(_lastpoint).MarkerSize = 0
