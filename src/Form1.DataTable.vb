@@ -9,7 +9,7 @@ Partial Public Class Form1
     Private _Wait As Integer
     Public Sub OpenData()
         Dim sValue As String
-        Dim stc(), ctc(), ctc1() As String
+        Dim sections(), fields(), records() As String
         Dim I As Integer
         Dim FileDialog As New OpenFileDialog
         FileDialog.FileName = "*.D"
@@ -22,28 +22,28 @@ Partial Public Class Form1
             sValue = myreader.ReadToEnd
             myreader.Close()
 
-            stc = sValue.Split(";")
+            sections = sValue.Split(";")
 
             ' Reads the format written by SaveData: "DATA;count;" then one record per row as four
             ' values joined by ":" and ended by "/". For example, two rows give
             ' "DATA;2;1:Tension:5.2:N/2:Compression:3.1:N/". A value containing ";", ":" or "/"
             ' would shift the fields.
-            If stc(0) = "DATA" Then
+            If sections(0) = "DATA" Then
                 Dim n As Integer
-                n = stc(1)
+                n = sections(1)
                 TabControl1.TabPages(1).Text = "Data(" & n & ")"
                 ToolStripLabel1.Text = "Total : " & n
                 DataGridView1.Rows.Clear()
                 DataGridView1.Rows.Add(n)
-                ctc1 = stc(2).Split("/")
+                records = sections(2).Split("/")
                 ' Only the first n records are read, so the empty piece after the final "/" is
                 ' never used.
                 For I = 0 To n - 1
-                    ctc = ctc1(I).Split(":")
-                    DataGridView1.Rows(I).Cells(0).Value = ctc(0)
-                    DataGridView1.Rows(I).Cells(1).Value = ctc(1)
-                    DataGridView1.Rows(I).Cells(2).Value = ctc(2)
-                    DataGridView1.Rows(I).Cells(3).Value = ctc(3)
+                    fields = records(I).Split(":")
+                    DataGridView1.Rows(I).Cells(0).Value = fields(0)
+                    DataGridView1.Rows(I).Cells(1).Value = fields(1)
+                    DataGridView1.Rows(I).Cells(2).Value = fields(2)
+                    DataGridView1.Rows(I).Cells(3).Value = fields(3)
                 Next I
                 Statistic()
             End If
@@ -56,9 +56,9 @@ Partial Public Class Form1
         If DataGridView1.RowCount > 0 Then
             Dim SaveFileDialog As New SaveFileDialog
             ' The record layout must stay in step with OpenData.
-            Dim allBills As String = "DATA;" & DataGridView1.RowCount & ";"
+            Dim allData As String = "DATA;" & DataGridView1.RowCount & ";"
             For i As Integer = 0 To DataGridView1.RowCount - 1
-                allBills = allBills & DataGridView1.Rows(i).Cells(0).Value & ":" & DataGridView1.Rows(i).Cells(1).Value & ":" & DataGridView1.Rows(i).Cells(2).Value & ":" & DataGridView1.Rows(i).Cells(3).Value & "/"
+                allData = allData & DataGridView1.Rows(i).Cells(0).Value & ":" & DataGridView1.Rows(i).Cells(1).Value & ":" & DataGridView1.Rows(i).Cells(2).Value & ":" & DataGridView1.Rows(i).Cells(3).Value & "/"
             Next
             SaveFileDialog.FileName = "DATA.D"
             SaveFileDialog.Title = "Save"
@@ -69,7 +69,7 @@ Partial Public Class Form1
             Try
                 ' Write all textvalues to a text file
                 Dim myWriter As New System.IO.StreamWriter(SaveFileDialog.FileName)
-                myWriter.Write(allBills) ' Write all values
+                myWriter.Write(allData) ' Write all values
                 myWriter.Close()
 
             Catch ex As Exception
@@ -217,21 +217,21 @@ Partial Public Class Form1
                 ' to this request. If the port fails here, it reconnects and skips the download.
                 Do Until SerialPort1.BytesToRead = 0
                     Application.DoEvents()
-                    Dim c As String = SerialPort1.ReadByte
+                    SerialPort1.ReadByte()
                 Loop
 
             Catch ex As Exception
                 ConnectGauge()
                 GoTo ResetButton
             End Try
-            Dim t As String
+            Dim caption As String
             Select Case My.Settings.SettingL
                 Case 0
-                    t = "Downloading...."
+                    caption = "Downloading...."
                 Case 1
-                    t = "กำลังดาวโหลด...."
+                    caption = "กำลังดาวโหลด...."
                 Case 2
-                    t = "ダウンロード...."
+                    caption = "ダウンロード...."
             End Select
 
 
@@ -239,27 +239,28 @@ Partial Public Class Form1
             ' repaint before the blocking reads start. _Wait is 1 from here on, so a second click
             ' cancels.
             For I As Double = 0 To 10000
-                Me.ToolStripButton6.Text = t
+                Me.ToolStripButton6.Text = caption
                 Me.ToolStripButton6.BackColor = Color.Red
                 _Wait = 1
                 Application.DoEvents()
             Next
 
             SerialPort1.Write("d")
-            Dim Qaw As DateTime
+            Dim nowT As DateTime
             Dim Data As String
 
-            ' Dt1 is when the last line came; more than a second without one ends the download.
-            Dim Dt1 As DateTime = Date.Now
-            Dim txt1() As String
+            ' lastLineT is when the last line came; more than a second without one ends the
+            ' download.
+            Dim lastLineT As DateTime = Date.Now
+            Dim fields() As String
 
             Do Until _Wait = 0
                 ' DoEvents lets a second click reach the Else branch below and cancel.
                 Application.DoEvents()
-                Qaw = Date.Now
+                nowT = Date.Now
 
                 If SerialPort1.BytesToRead > 0 Then
-                    Dt1 = Date.Now
+                    lastLineT = Date.Now
                     Try
                         ' Any read exception is treated as the end of the transfer and reported as
                         ' a complete download.
@@ -282,12 +283,12 @@ Partial Public Class Form1
                     ' Each line must have at least five space-separated fields. Field 1 starting
                     ' with "C" is compression and anything else is tension; field 3 is the force
                     ' and field 4 is the unit.
-                    txt1 = Data.Split(" ")
+                    fields = Data.Split(" ")
                     DataGridView1.Rows.Add(1)
                     ' The row number is the row count after the add, so numbering is 1-based and
                     ' continues after rows already in the table.
                     DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(0).Value = DataGridView1.RowCount
-                    If Microsoft.VisualBasic.Left(txt1(1), 1) = "C" Then
+                    If Microsoft.VisualBasic.Left(fields(1), 1) = "C" Then
                         Select Case My.Settings.SettingL
                             Case 0
                                 DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(1).Value = "Compression"
@@ -307,8 +308,8 @@ Partial Public Class Form1
                                 DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(1).Value = "引張（プル）"
                         End Select
                     End If
-                    DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(2).Value = txt1(3)
-                    DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(3).Value = txt1(4)
+                    DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(2).Value = fields(3)
+                    DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(3).Value = fields(4)
 
                 End If
 
@@ -324,7 +325,7 @@ Partial Public Class Form1
                         TabControl1.TabPages(1).Text = "データ(" & DataGridView1.RowCount & ")"
                 End Select
 
-                If Qaw.Subtract(Dt1).TotalSeconds > 1 Then
+                If nowT.Subtract(lastLineT).TotalSeconds > 1 Then
                     _Wait = 0
                     Exit Do
                 End If
