@@ -170,7 +170,7 @@ Partial Public Class Form1
         ' and the "NaN" axis values, use "." as the decimal separator on any system locale.
         System.Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
 
-        Call NEWW()
+        Call NewData()
         If My.Settings.ScaleGraph = 0 Then
             AutoToolStripMenuItem1.Checked = True
             FixToolStripMenuItem.Checked = False
@@ -189,11 +189,11 @@ Partial Public Class Form1
 
         Select Case My.Settings.SettingL
             Case 0
-                Call Ee()
+                Call EnglishSetting()
             Case 1
-                Call Tt()
+                Call ThaiSetting()
             Case 2
-                Call Jj()
+                Call JapaneseSetting()
         End Select
 
         ' The chart shows a window 5 units wide on the X axis at a time.
@@ -487,7 +487,7 @@ Partial Public Class Form1
         OpenData()
     End Sub
 
-    Sub NEWW()
+    Sub NewData()
         DataGridView1.Rows.Clear()
 
         Select Case My.Settings.SettingL

@@ -295,7 +295,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ExportDataLoggerToTextFileToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExportDataLoggerToTextFileToolStripMenuItem.Click
-        ExportTextFileSS()
+        ExportDataLoggerToText()
     End Sub
 
 End Class

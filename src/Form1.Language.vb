@@ -7,7 +7,7 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
 
-    Sub ExportTextFileSS()
+    Sub ExportDataLoggerToText()
 
         ' With no logged readings the method returns without opening a dialog.
         If _tempcount > 0 Then
@@ -16,7 +16,6 @@ Partial Public Class Form1
             Dim mData As String
             Dim dialog As New SaveFileDialog()
             Dim ct As Integer
-            Dim mdata1 As String
             ' Split replaces this array, so its declared size does not limit how many fields a
             ' line may have.
             Dim ColumnSplit(3) As String
@@ -38,10 +37,8 @@ Partial Public Class Form1
 
             'สร้างข้อมูลสำหรับบันทึก
             For ct = 0 To _tempcount - 1
-                'อ่านหนึ่งบรรทัด
-                mdata1 = _tempData(ct)
                 'แยกสตริงของหนึ่วบรรทัดออกมา
-                ColumnSplit = mdata1.Split(",") 'ใส่เครื่องหมายคั่น
+                ColumnSplit = _tempData(ct).Split(",") 'ใส่เครื่องหมายคั่น
                 ' Each _tempData entry must hold at least "time,force"; only the first two fields
                 ' are written, and an entry with no comma makes ColumnSplit(1) throw.
                 mData = mData & (ct + 1) & vbTab & ColumnSplit(0) & vbTab & vbTab & ColumnSplit(1) & vbCrLf 'เพิ่มเติมเครื่องหมายตัวอักษร
@@ -150,7 +147,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ExportDataLoggerToTextFileToolStripMenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExportDataLoggerToTextFileToolStripMenuItem1.Click
-        ExportTextFileSS()
+        ExportDataLoggerToText()
     End Sub
 
     Private Sub ExportDataTableToTextFileToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportDataTableToTextFileToolStripMenuItem.Click
@@ -165,7 +162,7 @@ Partial Public Class Form1
     ''' Switches the UI to Japanese; SettingL = 2 is also the value the export methods read to pick
     ''' Japanese headers and file names.
     ''' </summary>
-    Sub Jj()
+    Sub JapaneseSetting()
         My.Settings.SettingL = 2
         EnglishUnitedStatesToolStripMenuItem.Checked = False
         JapanToolStripMenuItem.Checked = True
@@ -274,7 +271,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Switches the UI to Thai; SettingL = 1 selects the Thai export headers.
     ''' </summary>
-    Sub Tt()
+    Sub ThaiSetting()
         My.Settings.SettingL = 1
         EnglishUnitedStatesToolStripMenuItem.Checked = False
         JapanToolStripMenuItem.Checked = False
@@ -370,7 +367,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Switches the UI to English; SettingL = 0 selects the English export headers.
     ''' </summary>
-    Sub Ee()
+    Sub EnglishSetting()
         My.Settings.SettingL = 0
         EnglishUnitedStatesToolStripMenuItem.Checked = True
         JapanToolStripMenuItem.Checked = False
@@ -470,21 +467,21 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' The labels are set first and NEWW runs afterwards.
+    ''' The labels are set first and NewData runs afterwards.
     ''' </summary>
     Private Sub EnglishUnitedStatesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EnglishUnitedStatesToolStripMenuItem.Click
-        Ee()
-        NEWW()
+        EnglishSetting()
+        NewData()
     End Sub
 
     Private Sub JapanToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles JapanToolStripMenuItem.Click
-        Jj()
-        NEWW()
+        JapaneseSetting()
+        NewData()
     End Sub
 
     Private Sub ไทยToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ไทยToolStripMenuItem.Click
-        Tt()
-        NEWW()
+        ThaiSetting()
+        NewData()
     End Sub
 
     ''' <summary>
