@@ -65,7 +65,7 @@ Partial Public Class Form1
         Dim xlapp As Object
         Try
             ' With no logged readings, nothing is created and no message is shown.
-            If _tempcount > 0 Then
+            If _loggedCount > 0 Then
                 Dim arr(2) As String
                 ' Excel is late-bound through COM, so no interop reference is needed. Every member
                 ' call below is resolved at run time.
@@ -102,9 +102,9 @@ Partial Public Class Form1
                 End Select
 
                 ' Data starts on row 2 below the header, so the last reading sits on row
-                ' _tempcount + 1. With 100 readings this gives =B101, the time of the last
+                ' _loggedCount + 1. With 100 readings this gives =B101, the time of the last
                 ' reading, shown as the total elapsed time.
-                osheet.cells(8, 7) = "=B" & _tempcount + 1
+                osheet.cells(8, 7) = "=B" & _loggedCount + 1
                 If _direction = 0 Then
                     Select Case My.Settings.SettingL
                         Case 0
@@ -117,12 +117,12 @@ Partial Public Class Form1
                             osheet.cells(2, 6) = "最小値"
                     End Select
 
-                    ' The range C2:C(_tempcount + 1) must match the rows written by the loop
+                    ' The range C2:C(_loggedCount + 1) must match the rows written by the loop
                     ' below. With 100 readings it is C2:C101.
-                    osheet.cells(1, 7) = "=Max(C2:C" & _tempcount + 1 & ")"
-                    osheet.cells(2, 7) = "=Min(C2:C" & _tempcount + 1 & ")"
-                    osheet.cells(3, 7) = "=AVERAGE(C2:C" & _tempcount + 1 & ")"
-                    osheet.cells(4, 7) = "=STDEV.S(C2:C" & _tempcount + 1 & ")"
+                    osheet.cells(1, 7) = "=Max(C2:C" & _loggedCount + 1 & ")"
+                    osheet.cells(2, 7) = "=Min(C2:C" & _loggedCount + 1 & ")"
+                    osheet.cells(3, 7) = "=AVERAGE(C2:C" & _loggedCount + 1 & ")"
+                    osheet.cells(4, 7) = "=STDEV.S(C2:C" & _loggedCount + 1 & ")"
 
                     osheet.cells(5, 7) = "=(G4/G3)*100"
 
@@ -140,20 +140,20 @@ Partial Public Class Form1
 
                     ' Compression readings are expected to be negative, so Min gives the largest
                     ' compression and Max the smallest, the reverse of the tension branch.
-                    osheet.cells(1, 7) = "=Min(C2:C" & _tempcount + 1 & ")"
-                    osheet.cells(2, 7) = "=Max(C2:C" & _tempcount + 1 & ")"
-                    osheet.cells(3, 7) = "=AVERAGE(C2:C" & _tempcount + 1 & ")"
-                    osheet.cells(4, 7) = "=STDEV.S(C2:C" & _tempcount + 1 & ")"
+                    osheet.cells(1, 7) = "=Min(C2:C" & _loggedCount + 1 & ")"
+                    osheet.cells(2, 7) = "=Max(C2:C" & _loggedCount + 1 & ")"
+                    osheet.cells(3, 7) = "=AVERAGE(C2:C" & _loggedCount + 1 & ")"
+                    osheet.cells(4, 7) = "=STDEV.S(C2:C" & _loggedCount + 1 & ")"
 
                     ' Multiplying by -1 keeps the COV positive when the average is negative, as it
                     ' is for compression readings.
                     osheet.cells(5, 7) = "=(G4/G3)*100*-1"
                 End If
 
-                For i = 0 To _tempcount - 1
+                For i = 0 To _loggedCount - 1
                     ' Each logged entry is "time,force". Field 0 goes to column B and field 1 to
                     ' column C. An entry without a comma makes arr(1) throw.
-                    arr = _tempData(i).Split(CChar(","))
+                    arr = _loggedData(i).Split(CChar(","))
                     osheet.cells(i + 2, 1) = i + 1
                     osheet.cells(i + 2, 2) = arr(0)
                     osheet.cells(i + 2, 3) = arr(1)

@@ -13,8 +13,8 @@ Partial Public Class Form1
 
     Private _ReadGraphStatus As Integer
     Private _lastpoint As Integer
-    Private _tempData(99999) As String 'เพิ่มเอง
-    Private _tempcount As Double
+    Private _loggedData(99999) As String 'เพิ่มเอง
+    Private _loggedCount As Double
 
 
     Private _autostopG As Boolean = True
@@ -163,7 +163,7 @@ Partial Public Class Form1
             nowT = Date.Now 'หาจำนวนวินาที  
             ' A run stopped before its first reading has lasted 0 s.
             tempTime = nowT
-            _tempcount = 0
+            _loggedCount = 0
 
             SerialPort1.Write("r")
 
@@ -243,17 +243,17 @@ Partial Public Class Form1
 
 
                         '============เก็บค่าใน Array  
-                        _tempData(_tempcount) = (dataTime & "," & dataForce)
-                        _tempcount = _tempcount + 1
+                        _loggedData(_loggedCount) = (dataTime & "," & dataForce)
+                        _loggedCount = _loggedCount + 1
 
                         '==loop for find max force
                         If dataForce > MaxF Then '----ข้อมูลกราฟตอนเกิน
                             MaxF = dataForce
-                            i = _tempcount - 1
+                            i = _loggedCount - 1
                         End If
                         If dataForce < MinF Then '----ข้อมูลกราฟตอนเกิน
                             MinF = dataForce
-                            j = _tempcount - 1
+                            j = _loggedCount - 1
                         End If
 
                         '================================================  
@@ -311,7 +311,7 @@ Partial Public Class Form1
 
                     Chart1.Series(3).Name = "Real-Time: -"
 
-                    Chart1.Series(4).Name = "Data Logger : " & _tempcount & " set"
+                    Chart1.Series(4).Name = "Data Logger : " & _loggedCount & " set"
                     NewToolStripMenuItem1.Text = "START Plot Graph"
 
                 Case 1
@@ -327,7 +327,7 @@ Partial Public Class Form1
 
                     Chart1.Series(3).Name = "แรงที่วัดได้: -"
 
-                    Chart1.Series(4).Name = "ชุดข้อมูลที่วัดได้ : " & _tempcount & " ชุด"
+                    Chart1.Series(4).Name = "ชุดข้อมูลที่วัดได้ : " & _loggedCount & " ชุด"
                     NewToolStripMenuItem1.Text = "เริ่มทดสอบ"
                 Case 2
                     If _direction = 0 Then
@@ -342,7 +342,7 @@ Partial Public Class Form1
 
                     Chart1.Series(3).Name = "リアルタイム測定値 : -"
 
-                    Chart1.Series(4).Name = "記録測定値 : " & _tempcount & " 個"
+                    Chart1.Series(4).Name = "記録測定値 : " & _loggedCount & " 個"
                     NewToolStripMenuItem1.Text = "グラフ開始"
 
             End Select
@@ -398,7 +398,7 @@ Partial Public Class Form1
                         If Parts.Length < 3 OrElse Not IsNumeric(Parts(2)) Then Continue Do
 
                         ' A run without readings has no sample here; Split takes the empty slot as "".
-                        Dim sample() As String = Microsoft.VisualBasic.Split(_tempData(i), ",")
+                        Dim sample() As String = Microsoft.VisualBasic.Split(_loggedData(i), ",")
 
                         MaxF = Parts(2)
                         peakData = sample(0) & "," & Parts(2)
@@ -422,7 +422,7 @@ Partial Public Class Form1
                         If Parts.Length < 3 OrElse Not IsNumeric(Parts(2)) Then Continue Do
 
                         ' A run without readings has no sample here; Split takes the empty slot as "".
-                        Dim sample() As String = Microsoft.VisualBasic.Split(_tempData(j), ",")
+                        Dim sample() As String = Microsoft.VisualBasic.Split(_loggedData(j), ",")
 
                         MinF = Parts(2)
                         peakData = sample(0) & ",-" & Parts(2)
@@ -444,20 +444,20 @@ Partial Public Class Form1
                 ' Overwrites the logged sample at the loop's peak index with the gauge's peak,
                 ' keeping that sample's time. This must happen before i is reused as the redraw
                 ' counter below.
-                _tempData(i) = peakData
+                _loggedData(i) = peakData
             Else
-                _tempData(j) = peakData
+                _loggedData(j) = peakData
             End If
 
-            ' The chart is rebuilt from _tempData so the replaced peak value appears on the plot.
+            ' The chart is rebuilt from _loggedData so the replaced peak value appears on the plot.
             Chart1.Series(0).Points.Clear()
 
             '============================================================================
             '----เพื่อ Plot Graph ใหม่ เนื่องจากจากเปลี่ยนค่า max force
 
-            For i = 0 To _tempcount - 1
+            For i = 0 To _loggedCount - 1
 
-                Dim sample() As String = _tempData(i).Split(CChar(","))
+                Dim sample() As String = _loggedData(i).Split(CChar(","))
 
                 nowX = sample(0)
                 nowY = sample(1)

@@ -10,7 +10,7 @@ Partial Public Class Form1
     Sub ExportDataLoggerToText()
 
         ' With no logged readings the method returns without opening a dialog.
-        If _tempcount > 0 Then
+        If _loggedCount > 0 Then
 
 
             Dim mData As String
@@ -36,10 +36,10 @@ Partial Public Class Form1
             End Select
 
             'สร้างข้อมูลสำหรับบันทึก
-            For ct = 0 To _tempcount - 1
+            For ct = 0 To _loggedCount - 1
                 'แยกสตริงของหนึ่วบรรทัดออกมา
-                ColumnSplit = _tempData(ct).Split(",") 'ใส่เครื่องหมายคั่น
-                ' Each _tempData entry must hold at least "time,force"; only the first two fields
+                ColumnSplit = _loggedData(ct).Split(",") 'ใส่เครื่องหมายคั่น
+                ' Each _loggedData entry must hold at least "time,force"; only the first two fields
                 ' are written, and an entry with no comma makes ColumnSplit(1) throw.
                 mData = mData & (ct + 1) & vbTab & ColumnSplit(0) & vbTab & vbTab & ColumnSplit(1) & vbCrLf 'เพิ่มเติมเครื่องหมายตัวอักษร
             Next
